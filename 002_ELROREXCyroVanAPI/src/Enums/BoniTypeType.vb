@@ -1,0 +1,10 @@
+Namespace Enums
+
+    Public Enum BoniTypeType
+        NotSet = -1 'Default State
+
+        Value = 0
+        KM
+    End Enum
+
+End Namespace

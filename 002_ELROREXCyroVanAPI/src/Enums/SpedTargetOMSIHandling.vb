@@ -1,0 +1,9 @@
+Namespace Enums
+
+Public Enum SpedTargetOMSIHandling
+    AllTasks = 0
+    OnlyOMSITasks = 1
+    NoOMSITasks = 2
+End Enum
+
+End Namespace

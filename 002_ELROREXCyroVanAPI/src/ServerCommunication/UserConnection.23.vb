@@ -1,0 +1,71 @@
+Imports ELROREX.CyroVan.API.Enums
+Imports ELROREX.CyroVan.API.Objects.Files
+Imports ELROREX.CyroVan.API.Objects.Money
+Imports ELROREX.CyroVan.API.Objects.Speditions
+Imports ELROREX.CyroVan.API.Objects.Users
+Imports ELROREX.CyroVan.API.ServerCommunication.Answers
+Imports ELROREX.CyroVan.API.ServerCommunication.FilesHandler
+Imports ELROREX.CyroVan.API.ServerCommunication.Helper
+
+Namespace ServerCommunication
+
+Partial Public Class UserConnection
+    Inherits AbstractClient
+
+#Region "Administration"
+
+
+#Region "Sped"
+    'Admin SpedCMDS
+
+    Public Async Function Admin_getSpedTasks(sped As Spedition) As Task(Of ListAnswer(Of PartialETSTaskInfo))
+        Dim result = Await DoRequestListAnswer(Of PartialETSTaskInfo)(OrderEnum.AdminSpedGetTasks, sped).ConfigureAwait(False)
+
+        Return result
+    End Function
+
+    Public Async Function Admin_getSpedRanks(sped As Spedition) As Task(Of ListAnswer(Of Rank))
+        Dim result = Await DoRequestListAnswer(Of Rank)(OrderEnum.AdminSpedGetRanks, sped).ConfigureAwait(False)
+
+        Return result
+    End Function
+
+    'This cannot be undone!
+    Public Async Function AbortTask(id As Integer) As Task(Of GenericAnswer)
+        Dim result = Await DoRequestGeneric(OrderEnum.TaskAbort, id).ConfigureAwait(False)
+
+        Return result
+    End Function
+
+
+    Public Async Function Admin_getSpedBankAccount(sped As Spedition) As Task(Of ListAnswer(Of BankAccount))
+        Dim result = Await DoRequestListAnswer(Of BankAccount)(OrderEnum.AdminSpedGetBankAccounts, sped).ConfigureAwait(False)
+
+        Return result
+    End Function
+
+    Public Async Function Admin_getSpedAnnouncement(sped As Spedition) As Task(Of Answer(Of String))
+        Dim result = Await DoRequestAnswer(Of String)(OrderEnum.AdminSpedGetAnnouncement, sped).ConfigureAwait(False)
+
+        Return result
+    End Function
+
+    Public Async Function Admin_setSpedAnnouncement(sped As Spedition, announcement As String) As Task(Of GenericAnswer)
+        Dim result = Await DoRequestGeneric(OrderEnum.AdminSpedSetAnnouncement, sped, announcement).ConfigureAwait(False)
+
+        Return result
+    End Function
+
+
+    Public Async Function Admin_spedChangeName(sped As Spedition, name As String, shortname As String) As Task(Of GenericAnswer)
+        Dim result = Await DoRequestGeneric(OrderEnum.AdminSpedChangeName, sped, name, shortname).ConfigureAwait(False)
+
+        Return result
+    End Function
+
+#End Region
+#End Region
+
+End Class
+
+End Namespace
