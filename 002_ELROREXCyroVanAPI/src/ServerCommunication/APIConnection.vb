@@ -26,7 +26,7 @@ Public Class APIConnection
                 Try
                     Helpers.Funktionen.CallEvent(TaskChangedEvent, Sub() RaiseEvent TaskChanged(Helpers.JSONManagement.FromJSON(Of Objects.Speditions.Task)(info.Arguments(0), Nothing)))
                 Catch
-                    Helpers.Funktionen.CallEvent(TaskChangedEvent, Sub() RaiseEvent TaskChanged(Helpers.JSONManagement.FromJSON(Of Objects.Speditions.Task)(Nothing, Nothing)))
+                    Helpers.Funktionen.CallEvent(TaskChangedEvent, Sub() RaiseEvent TaskChanged(Nothing))
                 End Try
             Case "\ownTaskRemoved"
                 Helpers.Funktionen.CallEvent(TaskChangedEvent, Sub() RaiseEvent TaskChanged(Nothing))

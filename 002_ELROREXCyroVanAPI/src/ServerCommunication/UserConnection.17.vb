@@ -53,7 +53,7 @@ Namespace ServerCommunication
 			Return Await DoRequestListAnswer(Of Job)(OrderEnum.KontorGetAcceptedOffers, game, showFinished).ConfigureAwait(False)
 		End Function
 
-		Public Async Function KontorBuyTrailer(licensePlate As String, place As OwnedBranch, type As KontorTrailerType) As Task(Of GenericAnswer)
+		Public Async Function KontorBuyTrailer(licensePlate As String, place As Speditions.OwnedBranch, type As KontorTrailerType) As Task(Of GenericAnswer)
 			Return Await DoRequestGeneric(OrderEnum.KontorBuyTrailer, licensePlate, If(place Is Nothing, 0, place.ID), type).ConfigureAwait(False)
 		End Function
 

@@ -10,14 +10,14 @@ Partial Public Class UserConnection
     Inherits Helper.AbstractClient
 
 #Region "Kontor"
-    Public Async Function KontorAddToPart(jp As JobPart, offer As Job, weight As Integer) As Task(Of GenericAnswer) 'Kontor auf JobPart anbieten
+    Public Async Function KontorAddToPart(jp As JobPart, offer As Objects.Kontor.Job, weight As Integer) As Task(Of GenericAnswer) 'Kontor auf JobPart anbieten
         If jp Is Nothing Then Throw New ArgumentNullException("jp")
         If offer Is Nothing Then Throw New ArgumentNullException("offer")
         Dim ans As GenericAnswer = Await DoRequestGeneric(OrderEnum.KontorAddToPart, jp.ID, offer.ID, weight).ConfigureAwait(False)
         Return ans
     End Function
 
-    Public Async Function KontorDelFromPart(jp As JobPart, offer As Job) As Task(Of GenericAnswer)
+    Public Async Function KontorDelFromPart(jp As JobPart, offer As Objects.Kontor.Job) As Task(Of GenericAnswer)
         Dim ans As GenericAnswer = Await DoRequestGeneric(OrderEnum.KontorDeleteFromPart, jp.ID, offer.ID).ConfigureAwait(False)
         Return ans
     End Function

@@ -16,17 +16,17 @@ Namespace ServerCommunication
         Inherits Helper.AbstractClient
 
 #Region "Kontor"
-        Public Async Function Admin_KontorCreateTask(Game As GameEnum, weight As Integer, start As CompanyCity, dest As CompanyCity, freight As Freight, expiration As Date, user As User, comment As String) As task(Of Answer(Of JobOffer))
+        Public Async Function Admin_KontorCreateTask(Game As GameEnum, weight As Integer, start As CompanyCity, dest As CompanyCity, freight As Objects.Kontor.Freight, expiration As Date, user As User, comment As String) As task(Of Answer(Of JobOffer))
             Return Await DoRequestAnswer(Of JobOffer)(OrderEnum.AdminKontorCreateTask, Game, weight, start.ID, dest.ID, freight.ID, expiration, user.ID, comment).ConfigureAwait(False)
         End Function
 
-        Public Async Function Admin_KontorGetFreights() As task(Of ListAnswer(Of Freight))
-            Return Await DoRequestListAnswer(Of Freight)(OrderEnum.AdminKontorFreightGet).ConfigureAwait(False)
+        Public Async Function Admin_KontorGetFreights() As task(Of ListAnswer(Of Objects.Kontor.Freight))
+            Return Await DoRequestListAnswer(Of Objects.Kontor.Freight)(OrderEnum.AdminKontorFreightGet).ConfigureAwait(False)
         End Function
         Public Async Function Admin_KontorAddFreight(Name As String, PrizeCoefficient As Double) As Task(Of GenericAnswer)
             Return Await DoRequestGeneric(OrderEnum.AdminKontorFreightAdd, Name, PrizeCoefficient).ConfigureAwait(False)
         End Function
-        Public Async Function Admin_KontorEnableFreight(freight As Freight) As task(Of GenericAnswer)
+        Public Async Function Admin_KontorEnableFreight(freight As Objects.Kontor.Freight) As task(Of GenericAnswer)
             Return Await DoRequestGeneric(OrderEnum.AdminKontorFreightEnable, freight.ID).ConfigureAwait(False)
         End Function
 #Region "RealEco"
@@ -35,11 +35,11 @@ Namespace ServerCommunication
         End Function
 #End Region
 
-        Public Async Function Admin_KontorDisableFreight(freight As Freight) As Task(Of GenericAnswer)
+        Public Async Function Admin_KontorDisableFreight(freight As Objects.Kontor.Freight) As Task(Of GenericAnswer)
             Return Await DoRequestGeneric(OrderEnum.AdminKontorFreightDisable, freight.ID).ConfigureAwait(False)
         End Function
 
-        Public Async Function Admin_KontorFreightAddSource(freight As Freight, category As CompanyCategory) As Task(Of GenericAnswer)
+        Public Async Function Admin_KontorFreightAddSource(freight As Objects.Kontor.Freight, category As CompanyCategory) As Task(Of GenericAnswer)
             Return Await DoRequestGeneric(OrderEnum.AdminKontorFreightAddSourceCategory, freight.ID, category.ID).ConfigureAwait(False)
         End Function
 #End Region

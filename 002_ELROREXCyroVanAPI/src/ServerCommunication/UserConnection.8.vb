@@ -51,15 +51,15 @@ Namespace ServerCommunication
                                           {sT.ID, u.ID}).ConfigureAwait(False)
         End Function
 
-        Public Async Function ChangeTruckImage(truck As Truck, screenshot As Image) As Task(Of GenericAnswer)
+        Public Async Function ChangeTruckImage(truck As Speditions.Truck, screenshot As Image) As Task(Of GenericAnswer)
             Return Await DoRequestGeneric(OrderEnum.TruckChgImage, {truck.ID, screenshot.ImageToBytes(Drawing.Imaging.ImageFormat.Jpeg)}).ConfigureAwait(False)
         End Function
 
-        Public Async Function ResetTruckImage(truck As Truck) As Task(Of GenericAnswer)
+        Public Async Function ResetTruckImage(truck As Speditions.Truck) As Task(Of GenericAnswer)
             Return Await DoRequestGeneric(OrderEnum.TruckResetImage, {truck.ID}).ConfigureAwait(False)
         End Function
 
-        Public Async Function TruckTransfer(truck As Truck, city As City) As Task(Of Answer(Of String))
+        Public Async Function TruckTransfer(truck As Speditions.Truck, city As City) As Task(Of Answer(Of String))
             Return Await DoRequestAnswer(Of String)(OrderEnum.TruckTransfer, {truck.ID, city.ID}).ConfigureAwait(False)
         End Function
 

@@ -12,46 +12,38 @@ Namespace ServerCommunication
     ' -----------------------------------------------------------------------------
     Partial Public Class UserConnection : Inherits AbstractClient
 
-        Private _NotificationDictionary As Dictionary(Of NotificationType, Integer)
-
         Public Event UpdateUploaded As UpdateUploadedEventHandler
         Public Event NotificationCountChanged As NotificationCountChangedEventHandler
-
-        Public ReadOnly Property NotificationDictionary As Dictionary(Of NotificationType, Integer)
-            Get
-                Return _NotificationDictionary
-            End Get
-        End Property
 
 
         Protected Overrides Sub HandleServerInfo(ByVal info As ServerAnswer)
             Select Case info.Order
-                Case "\removeinfo" : Funktionen.CallEvent(RemoveConvInfoEvent, Sub() RaiseEvent RemoveConvInfo(info.Arguments))
-                Case "\userlogoff" : Funktionen.CallEvent(UserLogOutEvent, Sub() RaiseEvent UserLogOut(info.Arguments))
-                Case "\userlogin" : Funktionen.CallEvent(UserLogInEvent, Sub() RaiseEvent UserLogIn(info.Arguments))
-                Case "\updateConvInfo" : Funktionen.CallEvent(UpdateConvInfoEvent, Sub() RaiseEvent UpdateConvInfo(info.Arguments))
-                Case "\convoyInfo" : Funktionen.CallEvent(AddConvInfoEvent, Sub() RaiseEvent AddConvInfo(info.Arguments))
-                Case "\announce" : Funktionen.CallEvent(AnnounceEvent, Sub() RaiseEvent Announce(info.Arguments))
-                Case "\toastannounce" : Funktionen.CallEvent(ToastAnnouncementEvent, Sub() RaiseEvent ToastAnnouncement(info.Arguments))
-                Case "\convoyleave" : Funktionen.CallEvent(ConvoyLeftEvent, Sub() RaiseEvent ConvoyLeft(info.Arguments))
-                Case "\convoyjoin" : Funktionen.CallEvent(ConvoyJoinedEvent, Sub() RaiseEvent ConvoyJoined(info.Arguments))
+                Case "\removeinfo" : Funktionen.CallEvent(RemoveConvInfoEvent, Sub() RaiseEvent RemoveConvInfo(CInt(info.Arguments(0))))
+                Case "\userlogoff" : Funktionen.CallEvent(UserLogOutEvent, Sub() RaiseEvent UserLogOut(CStr(info.Arguments(0))))
+                Case "\userlogin" : Funktionen.CallEvent(UserLogInEvent, Sub() RaiseEvent UserLogIn(CStr(info.Arguments(0))))
+                Case "\updateConvInfo" : Funktionen.CallEvent(UpdateConvInfoEvent, Sub() RaiseEvent UpdateConvInfo(CInt(info.Arguments(0)), JSONManagement.FromJSON(Of List(Of ConvoyInfoPart))(info.Arguments(1), Nothing)))
+                Case "\convoyInfo" : Funktionen.CallEvent(AddConvInfoEvent, Sub() RaiseEvent AddConvInfo(JSONManagement.FromJSON(Of ConvoyInfo)(info.Arguments(0), Nothing)))
+                Case "\announce" : Funktionen.CallEvent(AnnounceEvent, Sub() RaiseEvent Announce(CStr(info.Arguments(0))))
+                Case "\toastannounce" : Funktionen.CallEvent(ToastAnnouncementEvent, Sub() RaiseEvent ToastAnnouncement(CStr(info.Arguments(0)), JSONManagement.FromJSON(Of ToastAnnouncementType)(info.Arguments(1), Nothing)))
+                Case "\convoyleave" : Funktionen.CallEvent(ConvoyLeftEvent, Sub() RaiseEvent ConvoyLeft(CStr(info.Arguments(0))))
+                Case "\convoyjoin" : Funktionen.CallEvent(ConvoyJoinedEvent, Sub() RaiseEvent ConvoyJoined(CStr(info.Arguments(0))))
                 Case "\convoyend" : Funktionen.CallEvent(ConvoyFinishedEvent, Sub() RaiseEvent ConvoyFinished())
-                Case "\convoyinvite" : Funktionen.CallEvent(NewConvoyInviteEvent, Sub() RaiseEvent NewConvoyInvite(info.Arguments))
-                Case "\newPM" : Funktionen.CallEvent(NewChatMessageRecievedEvent, Sub() RaiseEvent NewChatMessageRecieved(info.Arguments))
+                Case "\convoyinvite" : Funktionen.CallEvent(NewConvoyInviteEvent, Sub() RaiseEvent NewConvoyInvite(CStr(info.Arguments(0)), CStr(info.Arguments(1))))
+                Case "\newPM" : Funktionen.CallEvent(NewChatMessageRecievedEvent, Sub() RaiseEvent NewChatMessageRecieved(JSONManagement.FromJSON(Of Objects.ChatSystem.Chat)(info.Arguments(0), Nothing), JSONManagement.FromJSON(Of Objects.ChatSystem.ChatMessage)(info.Arguments(1), Nothing)))
                 Case "\announcement"
                     Dim myAnnounce = JSONManagement.FromJSON(Of Announcement)(info.Arguments(0).ToString(), Nothing)
                     If myAnnounce Is Nothing Then
-                        Funktionen.CallEvent(AnnounceEvent, Sub() RaiseEvent Announce(info.Arguments))
+                        Funktionen.CallEvent(AnnounceEvent, Sub() RaiseEvent Announce(CStr(info.Arguments(0))))
                     Else
                         Funktionen.CallEvent(NewAnnouncementEvent, Sub() RaiseEvent NewAnnouncement(myAnnounce))
                     End If
-                Case "\kontorready" : Funktionen.CallEvent(KontorReadyEvent, Sub() RaiseEvent KontorReady(info.Arguments))
-                Case "\kontornolongerready" : Funktionen.CallEvent(KontorNoLongerReadyEvent, Sub() RaiseEvent KontorNoLongerReady(info.Arguments))
+                Case "\kontorready" : Funktionen.CallEvent(KontorReadyEvent, Sub() RaiseEvent KontorReady(JSONManagement.FromJSON(Of Objects.Kontor.JobPart)(info.Arguments(0), Nothing)))
+                Case "\kontornolongerready" : Funktionen.CallEvent(KontorNoLongerReadyEvent, Sub() RaiseEvent KontorNoLongerReady(JSONManagement.FromJSON(Of Objects.Kontor.JobPart)(info.Arguments(0), Nothing)))
                 Case "\requeststarttask" : Funktionen.CallEvent(StartTaskRequestedEvent, Sub() RaiseEvent StartTaskRequested())
                 Case "\refreshdrive" : Funktionen.CallEvent(RefreshDriveEvent, Sub() RaiseEvent RefreshDrive())
                 Case "\requestfinishtask" : Funktionen.CallEvent(FinishTaskRequestedEvent, Sub() RaiseEvent FinishTaskRequested())
-                Case "\achievementsrecalculated" : Funktionen.CallEvent(AchievementsRecalculatedEvent, Sub() RaiseEvent AchievementsRecalculated(info.Arguments))
-                Case "\updateuploaded" : Funktionen.CallEvent(UpdateUploadedEvent, Sub() RaiseEvent UpdateUploaded(info.Arguments))
+                Case "\achievementsrecalculated" : Funktionen.CallEvent(AchievementsRecalculatedEvent, Sub() RaiseEvent AchievementsRecalculated(JSONManagement.FromJSON(Of Objects.Users.Achievements)(info.Arguments(0), Nothing)))
+                Case "\updateuploaded" : Funktionen.CallEvent(UpdateUploadedEvent, Sub() RaiseEvent UpdateUploaded(CStr(info.Arguments(0))))
                 Case "\notificationcount"
                     Dim notificationTypeAnswer = JSONManagement.FromJSON(Of NotificationType)(info.Arguments(0).ToString(), Nothing)
                     Dim count = CInt(info.Arguments(1))

@@ -29,7 +29,7 @@ Partial Public Class UserConnection
     End Function
 
     Public Async Function PlusTransferTime(user As User, time As TimeSpan) As Task(Of Answer(Of String))
-        Return Await Me.DoOTPRequestAnswer(Of String)(OrderEnum.PlusTransferedTimeByTeammate, Await Me.OTPHandler.Invoke(), user.ID, time.Ticks)
+        Return Await Me.DoOTPRequestAnswer(Of String)(OrderEnum.PlusTransferTime, Await Me.OTPHandler.Invoke(), user.ID, time.Ticks)
     End Function
 
     Public Async Function ChatGetOwnChats() As Task(Of ListAnswer(Of Chat))

@@ -26,6 +26,7 @@ Namespace ServerCommunication
             NotificationDictionary.Add(NotificationType.SpeditionApplications, 0)
             NotificationDictionary.Add(NotificationType.SpeditionPartnerships, 0)
             NotificationDictionary.Add(NotificationType.SpeditionTrucksNeedRepair, 0)
+            NotificationDictionary.Add(NotificationType.SpeditionTrailerNeedRepair, 0)
             NotificationDictionary.Add(NotificationType.UserFriendshipRequests, 0)
             NotificationDictionary.Add(NotificationType.UserTicketNeedAnswer, 0)
             NotificationDictionary.Add(NotificationType.UserUnreadChatMessages, 0)

@@ -6,7 +6,7 @@ Namespace Objects.Live
         Private Shared ReadOnly Log As NLog.Logger = NLog.LogManager.GetCurrentClassLogger
 
         Private _ID As Integer
-        Private _Location As Maps.IPLocation
+        Private _Location As IPLocation
         Private _UserName As String
         Private _Spedition As Spedition
         Private _ConvoyInfo As ConvoyInfo
@@ -16,7 +16,7 @@ Namespace Objects.Live
                 Return _ID
             End Get
         End Property
-        Public ReadOnly Property Location As Maps.IPLocation
+        Public ReadOnly Property Location As IPLocation
             Get
                 Return _Location
             End Get
@@ -48,14 +48,14 @@ Namespace Objects.Live
             End Get
         End Property
 
-        Friend Sub New(ID As Integer, UserName As String, location As Maps.IPLocation, ci As ConvoyInfo)
+        Friend Sub New(ID As Integer, UserName As String, location As IPLocation, ci As ConvoyInfo)
             Me._Location = location
             Me._UserName = UserName
             Me._Spedition = Nothing
             Me._ID = ID
             Me._ConvoyInfo = ci
         End Sub
-        Friend Sub New(ID As Integer, userName As String, Spedition As Spedition, location As Maps.IPLocation, ci As ConvoyInfo)
+        Friend Sub New(ID As Integer, userName As String, Spedition As Spedition, location As IPLocation, ci As ConvoyInfo)
             Me._Location = location
             Me._UserName = userName
             Me._Spedition = Spedition

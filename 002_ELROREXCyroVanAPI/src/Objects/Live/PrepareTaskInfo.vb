@@ -16,7 +16,7 @@ Namespace Objects.Live
         Private _StartCompany As Company
         Private _DestCompany As Company
         Private _Maps As List(Of Map)
-        Private _Freight As Freight
+        Private _Freight As Maps.Freight
         Private _Truck As Truck
         Private _Trucktype As TruckType
         Private _DistanceToTruckPosition As Integer
@@ -70,7 +70,7 @@ Namespace Objects.Live
                 Return _Maps
             End Get
         End Property
-        Public ReadOnly Property Freight As Freight
+        Public ReadOnly Property Freight As Maps.Freight
             Get
                 Return _Freight
             End Get
@@ -117,7 +117,7 @@ Namespace Objects.Live
             Me._State = TaskPrepareState.NotNearPause
             Me._position = position
         End Sub
-        Friend Sub New(freight As Freight)
+        Friend Sub New(freight As Maps.Freight)
             Me._State = TaskPrepareState.FreightNotAllowed
             Me._Freight = freight
         End Sub
@@ -131,28 +131,28 @@ Namespace Objects.Live
             Me._Maps = maplist
         End Sub
 
-        Friend Sub New(start As City, dest As City, startComp As Company, destComp As Company, maps As List(Of Map), freight As Freight, distancetotruckposition As Integer, truck As Truck, trucktype As TruckType, jobpart As JobPart, CargoMarket As CargoMarketType)
+        Friend Sub New(start As City, dest As City, startComp As Company, destComp As Company, maps As List(Of Map), freight As Maps.Freight, distancetotruckposition As Integer, truck As Truck, trucktype As TruckType, jobpart As JobPart, CargoMarket As CargoMarketType)
             Me._State = TaskPrepareState.SuccessfullOwnTruck
             GenericSucessfull(start, dest, startComp, destComp, maps, freight, trucktype, jobpart, CargoMarket)
             Me._Truck = truck
             Me._TruckNeeds = TruckNeedsEnum.Nothing
             Me._DistanceToTruckPosition = distancetotruckposition
         End Sub
-        Friend Sub New(start As City, dest As City, startComp As Company, destComp As Company, maps As List(Of Map), freight As Freight, trucktype As TruckType, jobpart As JobPart, CargoMarket As CargoMarketType)
+        Friend Sub New(start As City, dest As City, startComp As Company, destComp As Company, maps As List(Of Map), freight As Maps.Freight, trucktype As TruckType, jobpart As JobPart, CargoMarket As CargoMarketType)
             Me._State = TaskPrepareState.SuccessfullRentTruck
             GenericSucessfull(start, dest, startComp, destComp, maps, freight, trucktype, jobpart, CargoMarket)
             Me._Truck = Nothing
             Me._TruckNeeds = TruckNeedsEnum.NotSet
             Me._DistanceToTruckPosition = -1
         End Sub
-        Friend Sub New(start As City, dest As City, startComp As Company, destComp As Company, maps As List(Of Map), freight As Freight, trucktype As TruckType, jobpart As JobPart, CargoMarket As CargoMarketType, TruckNeeds As TruckNeedsEnum)
+        Friend Sub New(start As City, dest As City, startComp As Company, destComp As Company, maps As List(Of Map), freight As Maps.Freight, trucktype As TruckType, jobpart As JobPart, CargoMarket As CargoMarketType, TruckNeeds As TruckNeedsEnum)
             Me._State = TaskPrepareState.RentTruckDueToMaintenance
             GenericSucessfull(start, dest, startComp, destComp, maps, freight, trucktype, jobpart, CargoMarket)
             Me._Truck = Nothing
             Me._TruckNeeds = TruckNeeds
             Me._DistanceToTruckPosition = -1
         End Sub
-        Friend Sub New(start As City, dest As City, startComp As Company, destComp As Company, maps As List(Of Map), freight As Freight, distancetotruckposition As Integer, trucktype As TruckType, jobpart As JobPart, CargoMarket As CargoMarketType)
+        Friend Sub New(start As City, dest As City, startComp As Company, destComp As Company, maps As List(Of Map), freight As Maps.Freight, distancetotruckposition As Integer, trucktype As TruckType, jobpart As JobPart, CargoMarket As CargoMarketType)
             Me._State = TaskPrepareState.RentTruckDueToDistance
             GenericSucessfull(start, dest, startComp, destComp, maps, freight, trucktype, jobpart, CargoMarket)
             Me._Truck = Nothing
@@ -160,7 +160,7 @@ Namespace Objects.Live
             Me._TruckNeeds = TruckNeedsEnum.NotSet
         End Sub
 
-        Friend Sub GenericSucessfull(start As City, dest As City, startComp As Company, destComp As Company, maps As List(Of Map), freight As Freight, trucktype As TruckType, jobpart As JobPart, CargoMarket As CargoMarketType)
+        Friend Sub GenericSucessfull(start As City, dest As City, startComp As Company, destComp As Company, maps As List(Of Map), freight As Maps.Freight, trucktype As TruckType, jobpart As JobPart, CargoMarket As CargoMarketType)
             Me._StartCity = start
             Me._DestCity = dest
             Me._StartCompany = startComp

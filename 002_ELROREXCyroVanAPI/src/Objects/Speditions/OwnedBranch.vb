@@ -24,7 +24,6 @@ Namespace Objects.Speditions
                 Return MaintenancePlaces > MaintenancePlacesUsed
             End Get
         End Property
-        <Text.Json.Serialization.JsonIgnore>
         <Newtonsoft.Json.JsonIgnore>
         Public ReadOnly Property BreakbulkCargoFilled As Mass
             Get

@@ -23,7 +23,7 @@ Public Class Task
     Public ReadOnly Property DestCity As City
     Public ReadOnly Property StartCompany As Company
     Public ReadOnly Property DestCompany As Company
-    Public ReadOnly Property Freight As Freight
+    Public ReadOnly Property Freight As Maps.Freight
     Public ReadOnly Property Freightweight As Integer
     Public ReadOnly Property DmgReport As String
     Public ReadOnly Property Value As Double
@@ -175,7 +175,7 @@ prec:
                    dest As City,
                    startComp As Company,
                    destComp As Company,
-                   freight As Freight,
+                   freight As Maps.Freight,
                    freightweight As Integer,
                    dmgreport As String,
                    value As Double,

@@ -47,7 +47,6 @@ Namespace Objects.Speditions
 
         Public ReadOnly Property CurrentTaskID As Integer
         Public ReadOnly Property NeededMaintenanceJobs As IReadOnlyCollection(Of NeededTruckMaintenance)
-        <JsonIgnore>
         <Newtonsoft.Json.JsonIgnore>
         Public ReadOnly Property DrivenDistance As Length
             Get

@@ -37,7 +37,7 @@ Namespace ServerCommunication.Answers
         ''' <summary>
         ''' The Freight of the task, if there is one
         ''' </summary>
-        Public ReadOnly Property Freight As Freight
+        Public ReadOnly Property Freight As Objects.Maps.Freight
         ''' <summary>
         ''' The Freight of the task plus something we do not know
         ''' </summary>
@@ -109,7 +109,7 @@ Namespace ServerCommunication.Answers
                     ' Arguments 0 to 10 are read by fixed position, so a task reply must carry at
                     ' least eleven of them.
                     _ID = CInt(SC.SA.Arguments(0))
-                    _Freight = JSONManagement.FromJSON(Of Freight)(SC.SA.Arguments(1))
+                    _Freight = JSONManagement.FromJSON(Of Objects.Maps.Freight)(SC.SA.Arguments(1))
                     _FreightWeight = SC.SA.Arguments(2)
                     _Startkm = SC.SA.Arguments(3)
                     _StartCity = JSONManagement.FromJSON(Of City)(SC.SA.Arguments(4))

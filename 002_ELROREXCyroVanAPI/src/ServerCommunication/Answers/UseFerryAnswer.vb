@@ -13,7 +13,7 @@ Public Class UseFerryAnswer
     Public Sub New(SC As ServerComm)
         MyBase.New(SC)
         Try
-            If SC.SA.State = Protocol.ServerAnswerState.success Then
+            If SC.SA.State = Protocol.ServerAnswerState.OK Then
                 Me._Successfull = True
                 Me._Amount = GetArgument(Of Integer)(0)
                 Me._Name = GetArgument(Of String)(1)

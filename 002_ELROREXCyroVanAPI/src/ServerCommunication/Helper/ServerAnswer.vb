@@ -43,7 +43,7 @@ Namespace ServerCommunication.Helper
                 .Order = Me.Order,
                 .State = Me.State
             }
-            result.Arguments.AddRange(From x In Me.Arguments Select ToAny(x))
+            result.Arguments.AddRange(From x In Me.Arguments Select ProtoExtensions.ToAny(x))
             result.AnswerToID = Me.AnswerToID
 
             Return result

@@ -78,7 +78,7 @@ Namespace ServerCommunication.Helper
                 .Order = Me.Order,
                 .ID = Me.ID
             }
-            result.Arguments.AddRange(From x In Me.Arguments Select ToAny(x))
+            result.Arguments.AddRange(From x In Me.Arguments Select ProtoExtensions.ToAny(x))
             result.OneTimePassword = Me.OneTimePassword
 
             Return result
