@@ -204,7 +204,7 @@ Public Class G15
 
             ' Company names are only appended while driving or waiting. In other states only the
             ' city names are shown.
-            If (cim.State = Enums.ConvoyInfoDriveState.DRIVE) Or (cim.State = Enums.ConvoyInfoDriveState.WAIT) Then
+            If (cim.State = Enums.ConvoyInfoDriveState.InDrive) Or (cim.State = Enums.ConvoyInfoDriveState.Paused) Then
                 nowDestNicht = acttask.StartCity.Name & " (" & cim.Task_StartCompany & ")"
                 weitereDest = acttask.DestCity.Name & " (" & cim.Task_DestCompany & ")"
             Else
@@ -299,7 +299,7 @@ Public Class G15
         Dim dist As String = ""
         Dim truck As String = ""
 
-        If (cim.State = Enums.ConvoyInfoDriveState.DRIVE) Or (cim.State = Enums.ConvoyInfoDriveState.WAIT) Then
+        If (cim.State = Enums.ConvoyInfoDriveState.InDrive) Or (cim.State = Enums.ConvoyInfoDriveState.Paused) Then
             If cim.SCS_Game = Enums.GameEnum.ATS Then
                 ' Distances are divided down to miles here and to km below, which treats them as
                 ' metres. For example, 160934.4 m remaining / 1609.344 = 100 mi, and 250000 m /

@@ -9,7 +9,7 @@ Module StartUp
     Dim cim As API.Objects.Live.DriverInfo
     Dim WithEvents conn As API.ServerCommunication.APIConnection
     Dim actTask As API.ServerCommunication.Answers.ActTaskAnswer
-    Dim whoami As API.ServerCommunication.Answers.Answer(Of API.Objects.Users.User)
+    Dim whoami As API.ServerCommunication.Answers.Answer(Of API.Objects.Live.WhoAmI)
     Dim timethread As Threading.Thread = New Threading.Thread(AddressOf Thread_time)
     Dim ni As NotifyIcon
 
@@ -18,6 +18,7 @@ Module StartUp
     Public ExecutionPath As String
     Public StartType As StartTypeEnum
     Public UpdateURL As String = "https://updates.example/Updates/CyroVan/"
+    Dim UpdateSite As String ' The update site's base URL, from the setting update.url.
     Public Settings As API.Helpers.JSONKeyValue = New API.Helpers.JSONKeyValue("{}")
 
     Private Sub Thread_time()
@@ -136,6 +137,10 @@ Module StartUp
 
         End Try
 
+        LoadSettings()
+        UpdateURL = Settings.GetValue(Of String)("update.url", UpdateURL)
+        UpdateSite = UpdateURL
+
         Try
             If StartType <> StartTypeEnum.Debug Then
                 If StartType = StartTypeEnum.Alpha Then
@@ -144,7 +149,7 @@ Module StartUp
                     UpdateURL += "Client/"
                 End If
 
-                If UpdateAvailable(FilePath, UpdateURL) Then
+                If Checking.UpdateAvailable(FilePath, UpdateURL) Then
                     If File.Exists(Path.Combine(FilePath, "Launcher.exe")) Then
                         File.Delete(Path.Combine(FilePath, "Launcher.exe"))
                     End If
@@ -159,8 +164,6 @@ Module StartUp
         Catch ex As Exception
             MsgBox("Fehler beim Überprüfen auf Updates. Sind möglicherweise Admin-Rechte erforderlich?" & vbNewLine & ex.Message & vbNewLine & ex.StackTrace)
         End Try
-
-        LoadSettings()
 
 
         If Process.GetProcessesByName("LCore").Count > 0 Then
@@ -191,7 +194,7 @@ Module StartUp
     Private Sub Conn_ConvoyInfoUpdated(changed As List(Of API.Objects.Live.ConvoyInfoPart)) Handles conn.OwnConvoyInfoUpdated
         Dim oldDmg As Double = Math.Round(cim.SCS_DamageFreight, 1)
         cim.RefreshData(changed)
-        If cim.State <> API.Enums.ConvoyInfoDriveState.NoTask Then
+        If cim.State <> API.Enums.ConvoyInfoDriveState.NoGame Then
             If Math.Abs(oldDmg - Math.Round(cim.SCS_DamageFreight, 1)) > 0.1 And Not g15 Is Nothing Then
                 g15.DrawMsgBox("Anhängerschaden!", "Erhöhung des Anhängerschadens auf " & cim.SCS_DamageFreight.ToString)
             End If
@@ -219,7 +222,7 @@ Module StartUp
 
     Private Sub Conn_connectionStatusChanged(newState As API.Enums.ConnectionState) Handles conn.ConnectionStatusChanged
         Select Case newState
-            Case API.Enums.ConnectionState.ConnectionLost
+            Case API.Enums.ConnectionState.Broken
                 If Not g15 Is Nothing Then g15.DrawCyroVan("Verbindung unterbrochen.")
             Case API.Enums.ConnectionState.Reconnecting
                 If Not g15 Is Nothing Then g15.DrawCyroVan("Verbindung wird wiederhergestellt...")
@@ -232,14 +235,14 @@ Module StartUp
         If Not g15 Is Nothing Then g15.DrawCyroVan("Erstelle Verbindung ...")
         Dim ip As String = Settings.GetValue(Of String)("server.ip", "server.example")
         Dim key As String = Settings.GetValue(Of String)("notificator.apikey", "")
-        conn = New API.ServerCommunication.APIConnection(ip, key, Function() Threading.Tasks.Task.FromResult(InputBox("Bitte gebe dein OneTimePassword ein.", , "")), Settings.GetValue(Of Integer)("server.apiport", 45349))
+        conn = New API.ServerCommunication.APIConnection(key, Function() Threading.Tasks.Task.FromResult(InputBox("Bitte gebe dein OneTimePassword ein.", , "")), ip, Settings.GetValue(Of Integer)("server.apiport", 45349))
 
 
         If Not g15 Is Nothing Then g15.DrawCyroVan("Verbinde zum Server ...")
         conn.Connect()
         If Not g15 Is Nothing Then g15.DrawCyroVan("Melde an ...")
         Select Case Await conn.Login()
-            Case API.Enums.LoginKeyAnswer.InvalidKey
+            Case API.Enums.LoginKeyAnswer.WrongKey
                 SetAPIKey()
         End Select
         ShowUserData()
@@ -255,7 +258,7 @@ Module StartUp
 
         If Not g15 Is Nothing Then
             g15.Clear()
-            g15.DrawUserNameAndTime(whoami.Result)
+            g15.DrawUserNameAndTime(New API.Objects.Users.User(whoami.Result.User))
             g15.DrawLiveData(cim)
             If actTask.IsTaskActive Then
                 g15.DrawTask(actTask, cim)
@@ -282,12 +285,12 @@ Module StartUp
     Private Sub Conn_KickedFromServer(reason As String) Handles conn.KickedFromServer
         openNotification("Vom Server gekickt", reason)
         If Not AppDomain.CurrentDomain.BaseDirectory.Contains("Debug") Then
-            If UpdateAvailable(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "CyroVan"), "https://updates.example/Updates/CyroVan/Client/") Then
+            If Checking.UpdateAvailable(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "CyroVan"), UpdateSite & "Client/") Then
                 If My.Computer.FileSystem.FileExists(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "CyroVan", "Launcher.exe")) Then
                     My.Computer.FileSystem.DeleteFile(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "CyroVan", "Launcher.exe"))
                 End If
-                My.Computer.Network.DownloadFile("https://updates.example/Updates/CyroVan/Client/Launcher.exe", Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "CyroVan", "Launcher.exe"))
-                Process.Start(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "CyroVan", "Launcher.exe"), "https://updates.example/Updates/CyroVan/Client/")
+                My.Computer.Network.DownloadFile(UpdateSite & "Client/Launcher.exe", Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "CyroVan", "Launcher.exe"))
+                Process.Start(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "CyroVan", "Launcher.exe"), UpdateSite & "Client/")
                 End
             End If
         End If
