@@ -1,16 +1,19 @@
+using System.Xml.Serialization;
+
 namespace STSPluginLib.XML
 {
     /// <summary>
-    /// Numbers are the server's type codes; values outside this list fail deserialization.
+    /// Numbers are the server's type codes, read and written through XmlEnum; values outside this
+    /// list fail deserialization.
     /// </summary>
     public enum STSShapeType
     {
-        Signal = 2,
-        WeicheUnten = 3,
-        WeicheOben = 4,
-        Bahnsteig = 5,
-        Einfahrt = 6,
-        Ausfahrt = 7,
-        Haltepunkt = 12,
+        [XmlEnum("2")] Signal = 2,
+        [XmlEnum("3")] WeicheUnten = 3,
+        [XmlEnum("4")] WeicheOben = 4,
+        [XmlEnum("5")] Bahnsteig = 5,
+        [XmlEnum("6")] Einfahrt = 6,
+        [XmlEnum("7")] Ausfahrt = 7,
+        [XmlEnum("12")] Haltepunkt = 12,
     }
 }
