@@ -1,0 +1,1 @@
+{"v_name":"ELROREX CyroVan","v_version":"1.0","v_internal":0,"v_executable":"Launcher.exe","v_files":[{"v_filename":"version.txt","v_hash":"2542b79651fab56d0ebfff75a0fdf7be","v_size":4}],"v_validate":"2026-12-18"}
