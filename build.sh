@@ -3,7 +3,7 @@
 # xunit's console runner under Mono (under Xvfb, for the windows) and prints "N passed, N failed".
 set -uo pipefail
 cd "$(dirname "$0")"
-export MONO_IOMAP=all
+export MONO_IOMAP=all MONO_REGISTRY_PATH="$PWD/out/registry"
 dotnet build ELROREX.sln -nologo -v q || exit 1
 [ "${1:-}" = test ] || exit 0
 
