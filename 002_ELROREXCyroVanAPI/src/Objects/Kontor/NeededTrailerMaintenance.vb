@@ -108,8 +108,8 @@ Namespace Objects.Kontor
             Me._Kind = kind
             Me._ExternalTime = TrailerMaintenance.GetMaintenanceTime(kind).Add(Timespan.FromHours(1))
             Me._InternalTime = TrailerMaintenance.GetMaintenanceTime(kind)
-            Me._ExternalCost = CInt(sparePartCost + maintenanceSalary * Me.InternalTime.Hours * 1.4)
-            Me._InternalCost = maintenanceSalary * Me.InternalTime.Hours
+            Me._ExternalCost = CInt(sparePartCost + maintenanceSalary * Me.InternalTime.TotalHours * 1.4)
+            Me._InternalCost = CInt(maintenanceSalary * Me.InternalTime.TotalHours)
             Me._CurrentKM = currentKM
             Me._Game = game
         End Sub

@@ -44,9 +44,11 @@ Friend Class SIIEnumerator : Implements IEnumerator(Of String)
             End If
             If Current.StartsWith("#") OrElse Current.StartsWith("//") Then Return MoveNext()
             If Current.StartsWith("/*") Then
-                While MoveNext()
-                    If Current.EndsWith("*/") Then Exit While
-                End While
+                If Not Current.EndsWith("*/") Then
+                    While MoveNext()
+                        If Current.EndsWith("*/") Then Exit While
+                    End While
+                End If
                 Return MoveNext()
             End If
 

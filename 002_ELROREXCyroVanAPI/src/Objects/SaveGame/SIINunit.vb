@@ -85,7 +85,7 @@ Public Class SIIValue
     Public Property Array() As String()
         Get
             If Not isArray AndAlso _Values(0) <> "0" Then Throw New InvalidCastException()
-            If Not isArray AndAlso _Values(0) = "0" AndAlso _Values.Length > 1 Then Return New String(0) {}
+            If Not isArray AndAlso _Values(0) = "0" AndAlso _Values.Length > 1 Then Return New String() {}
             Return _Values
         End Get
         Set(value As String())

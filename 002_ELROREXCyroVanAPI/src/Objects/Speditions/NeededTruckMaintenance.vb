@@ -115,8 +115,8 @@ Namespace Objects.Speditions
             _Kind = kind
             _ExternalTime = TruckMaintenance.GetMaintenanceTime(kind).Add(TimeSpan.FromHours(1))
             _InternalTime = TruckMaintenance.GetMaintenanceTime(kind)
-            _ExternalCost = CInt(sparePartCost + maintenanceSalary * InternalTime.Hours * 1.4)
-            _InternalCost = maintenanceSalary * InternalTime.Hours
+            _ExternalCost = CInt(sparePartCost + maintenanceSalary * InternalTime.TotalHours * 1.4)
+            _InternalCost = CInt(maintenanceSalary * InternalTime.TotalHours)
             _CurrentKM = currentKM
             _Game = game
 

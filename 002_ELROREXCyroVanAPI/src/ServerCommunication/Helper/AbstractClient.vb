@@ -107,13 +107,14 @@ Namespace ServerCommunication.Helper
             If wantAnswer Then id = CULng(Interlocked.Increment(LastID))
             Dim sc As New ServerComm(New ServerOrder(order, id, otp, args))
             If wantAnswer Then Waiting(id.Value) = sc
+            ' Processing before the write, since the answer may come before the write returns.
+            sc.SetProcessing()
             Try
                 Write(sc.SO)
-                sc.SetProcessing()
             Catch ex As Exception
                 Log.Warn(ex, "Could not send {Order}", order)
                 Waiting.TryRemove(id.GetValueOrDefault, Nothing)
-                Return sc
+                Return New ServerComm(sc.SO)
             End Try
             ' A lost connection ends the wait without an answer.
             If wantAnswer Then Await Task.WhenAny(sc.WaitAsync(), Lost.Task).ConfigureAwait(False)
