@@ -14,7 +14,7 @@ rm -rf "$results" && mkdir -p "$results"
 status=0
 for tests in */tests/bin/Debug/*.Tests.dll; do
   name=$(basename "$tests" .dll)
-  (cd "$(dirname "$tests")" && xvfb-run -a mono "$runner" "$name.dll" -noshadow -parallel none \
+  (cd "$(dirname "$tests")" && xvfb-run -a mono "$runner" "$name.dll" -noshadow -parallel none -appdomains denied \
     -xml "$OLDPWD/$results/$name.xml") || status=1
 done
 

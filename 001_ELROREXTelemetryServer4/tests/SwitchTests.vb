@@ -11,8 +11,8 @@ Public Class SwitchTests
     End Function
 
     Private Function StartWith(mono As String, ParamArray args As String()) As Process
-        Dim stubs = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs"))
-        Dim info As New ProcessStartInfo(mono, """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ELROREXTelemetryServer4.exe") & """ " & String.Join(" ", args)) With {.UseShellExecute = False}
+        Dim stubs = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(SwitchTests).Assembly.Location), "..", "..", "..", "..", "stubs"))
+        Dim info As New ProcessStartInfo(mono, """" & Path.Combine(Path.GetDirectoryName(GetType(SwitchTests).Assembly.Location), "ELROREXTelemetryServer4.exe") & """ " & String.Join(" ", args)) With {.UseShellExecute = False}
         info.EnvironmentVariables("MONO_REGISTRY_PATH") = Path.Combine(Scratch, "registry")
         info.EnvironmentVariables("NETSH_LOG") = Path.Combine(Scratch, "netsh.log")
         info.EnvironmentVariables("PATH") = stubs & ":" & Environment.GetEnvironmentVariable("PATH")

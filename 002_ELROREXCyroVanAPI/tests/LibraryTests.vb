@@ -149,7 +149,7 @@ Public Class LibraryTests
 
     <Fact>
     Public Sub STWConnectReadsTheLayout()
-        Dim simulator As New STSSimulator.Simulator(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "scenario.xml"))
+        Dim simulator As New STSSimulator.Simulator(Path.Combine(Path.GetDirectoryName(GetType(LibraryTests).Assembly.Location), "scenario.xml"))
         simulator.Start()
         Try
             Dim layout As New TaskCompletionSource(Of String)

@@ -12,7 +12,7 @@ namespace STSPluginLib.Tests
     public sealed class SimulatorFixture : IDisposable
     {
         private readonly STSSimulator.Simulator simulator =
-            new STSSimulator.Simulator(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "scenario.xml"));
+            new STSSimulator.Simulator(Path.Combine(Path.GetDirectoryName(typeof(SimulatorFixture).Assembly.Location), "scenario.xml"));
 
         public SimulatorFixture() => simulator.Start();
 

@@ -12,7 +12,7 @@ Imports Stub = DispatchServer.DispatchServer
 Public Class NotificatorTests
     Implements IDisposable
 
-    Private ReadOnly Server As New Stub(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data.json"), 0)
+    Private ReadOnly Server As New Stub(Path.Combine(Path.GetDirectoryName(GetType(NotificatorTests).Assembly.Location), "data.json"), 0)
 
     Public Sub New()
         Server.Start()
