@@ -32,9 +32,8 @@ namespace STSSimulator
         {
             var simulator = new Simulator(args.Length > 0 ? args[0] : Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "scenario.xml"));
             simulator.Start();
-            Console.WriteLine("STS simulator stand-in on 127.0.0.1:3691; Enter ends it.");
-            Console.ReadLine();
-            simulator.Stop();
+            Console.WriteLine("STS simulator stand-in on 127.0.0.1:3691; Ctrl+C ends it.");
+            Thread.Sleep(Timeout.Infinite);
         }
 
         public void Start()
