@@ -68,11 +68,18 @@ Public Class Server
     End Sub
 
     Private Sub Listen()
-        While Listener.IsListening
+        While True
+            Dim context As HttpListenerContext
             Try
-                Handle(Listener.GetContext())
+                context = Listener.GetContext()
             Catch ex As Exception
-                If Listener.IsListening Then Log.Warn(ex, "Error handling request")
+                ' GetContext throws once Stopp has closed the listener.
+                Return
+            End Try
+            Try
+                Handle(context)
+            Catch ex As Exception
+                Log.Warn(ex, "Error handling request")
             End Try
         End While
     End Sub
