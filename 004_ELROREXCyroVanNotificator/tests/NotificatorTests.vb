@@ -1,5 +1,4 @@
 Imports System.Reflection
-Imports System.Security.Cryptography
 Imports ELROREX.CyroVan.API
 Imports ELROREX.CyroVan.API.Helpers
 Imports LogiFrame
@@ -52,17 +51,16 @@ Public Class NotificatorTests
         File.WriteAllText(Path.Combine(folder, "a.txt"), "eins")
         Directory.CreateDirectory(Path.Combine(folder, "lib"))
         File.WriteAllText(Path.Combine(folder, "lib", "b.txt"), "zwei")
-        Dim hash = Function(text As String) String.Concat(MD5.Create().ComputeHash(System.Text.Encoding.UTF8.GetBytes(text)).Select(Function(b) b.ToString("x2")))
         Dim manifest As New UpdateData With {.v_files = New List(Of DownloadFile) From {
-            New DownloadFile With {.v_filename = "a.txt", .v_hash = hash("eins")},
-            New DownloadFile With {.v_filename = "lib/b.txt", .v_hash = hash("zwei")}}}
+            New DownloadFile With {.v_filename = "a.txt", .v_hash = Funktionen.GenerateMD5String("eins")},
+            New DownloadFile With {.v_filename = "lib/b.txt", .v_hash = Funktionen.GenerateMD5String("zwei")}}}
         Using web As New LocalWeb()
             web.Answers("/Client/data.php") = JSONSerializer(Of UpdateData).Serialize(manifest)
             Assert.False(Checking.UpdateAvailable(folder, web.Url & "Client/"))
-            manifest.v_files(1).v_hash = hash("drei")
+            manifest.v_files(1).v_hash = Funktionen.GenerateMD5String("drei")
             web.Answers("/Client/data.php") = JSONSerializer(Of UpdateData).Serialize(manifest)
             Assert.True(Checking.UpdateAvailable(folder, web.Url & "Client/"))
-            manifest.v_files(1) = New DownloadFile With {.v_filename = "fehlt.txt", .v_hash = hash("zwei")}
+            manifest.v_files(1) = New DownloadFile With {.v_filename = "fehlt.txt", .v_hash = Funktionen.GenerateMD5String("zwei")}
             web.Answers("/Client/data.php") = JSONSerializer(Of UpdateData).Serialize(manifest)
             Assert.True(Checking.UpdateAvailable(folder, web.Url & "Client/"))
         End Using
