@@ -178,6 +178,7 @@ Public Class MainWindow
         Server?.Stopp()
         ' NLog is flushed before Environment.Exit ends the process.
         NLog.LogManager.Shutdown()
+        NI_telemetry.Visible = False
         Environment.Exit(0)
     End Sub
 
@@ -195,6 +196,7 @@ Public Class MainWindow
         Catch ex As Exception
             Log.Error(ex, "Error on Reinstall Click!")
             MsgBox(My.Resources.AdministratorRightsNeeded, vbOKOnly)
+            NI_telemetry.Visible = True
         End Try
     End Sub
 
@@ -209,6 +211,7 @@ Public Class MainWindow
         Catch ex As Exception
             Log.Error(ex, "Error on Uninstall Click!")
             MsgBox(My.Resources.AdministratorRightsNeeded, vbOKOnly)
+            NI_telemetry.Visible = True
         End Try
     End Sub
 
@@ -237,6 +240,7 @@ Public Class MainWindow
         Catch ex As Exception
             Log.Error(ex, "Error on OMSI-Install Click!")
             MsgBox(My.Resources.AdministratorRightsNeeded, vbOKOnly)
+            NI_telemetry.Visible = True
         End Try
     End Sub
 End Class

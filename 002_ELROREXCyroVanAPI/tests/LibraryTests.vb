@@ -36,13 +36,17 @@ Public Class LibraryTests
 
     <Fact>
     Public Sub SettingsAndJsonRoundTrip()
-        Dim settings As New JSONKeyValue("{""server"":{""ip"":""127.0.0.1""}}")
+        Dim settings As New JSONKeyValue("{""server"":{""ip"":""127.0.0.1""},""notificator"":{}}")
         Assert.Equal("127.0.0.1", settings.GetValue(Of String)("server.ip", "server.example"))
         Assert.Equal(45349, settings.GetValue(Of Integer)("server.apiport", 45349))
+        Assert.Equal("demo-api-key", settings.GetValue(Of String)("notificator.apikey", "demo-api-key"))
         settings.SetValue("notificator.windows", False)
+        settings.SetValue("stw.ips", New List(Of String) From {"127.0.0.1"})
         settings.SetValue("server.ip", "10.0.0.1")
         Dim again As New JSONKeyValue(settings.ToJson())
         Assert.False(again.GetValue(Of Boolean)("notificator.windows", True))
+        Assert.Equal("demo-api-key", again.GetValue(Of String)("notificator.apikey"))
+        Assert.Equal({"127.0.0.1"}, again.GetValue(Of List(Of String))("stw.ips"))
         Assert.Equal(45349, again.GetValue(Of Integer)("server.apiport"))
         Assert.Equal("10.0.0.1", again.GetValue(Of String)("server.ip"))
 
@@ -55,13 +59,13 @@ Public Class LibraryTests
     <Fact>
     Public Sub SaveDataListsTheSavesOfEachProfile()
         Dim profile = Path.Combine("ETS", "profiles", "4D6178")
-        WriteFile(Path.Combine(profile, "profile.sii"), "SiiNunit" & vbCrLf & "{" & vbCrLf & "user_profile : _nameless.1 {" & vbCrLf & " profile_name: Max" & vbCrLf & "}" & vbCrLf & "}" & vbCrLf)
-        WriteFile(Path.Combine(profile, "save", "1", "info.sii"), "SiiNunit" & vbCrLf & "{" & vbCrLf & "save_container : _nameless.2 {" & vbCrLf & " name: ""Mein Spiel""" & vbCrLf & " file_time: 1700000000" & vbCrLf & "}" & vbCrLf & "}" & vbCrLf)
+        WriteFile(Path.Combine(profile, "profile.sii"), "SiiNunit" & vbLf & "{" & vbLf & "user_profile : _nameless.1 {" & vbLf & " profile_name: ""Erika M""" & vbLf & "}" & vbLf & "}" & vbLf)
+        WriteFile(Path.Combine(profile, "save", "1", "info.sii"), "SiiNunit" & vbCrLf & "{" & vbCrLf & "save_container : _nameless.2 {" & vbCrLf & " name: ""Feierabend: Hamburg""" & vbCrLf & " file_time: 1700000000" & vbCrLf & "}" & vbCrLf & "}" & vbCrLf)
         Directory.CreateDirectory(Path.Combine(Scratch, profile, "save", "autosave_1"))
         Dim saves = SaveData.getSaveData(Path.Combine(Scratch, "ETS"), Path.Combine(Scratch, "ATS"), New List(Of String))
         Dim save = Assert.Single(saves)
-        Assert.Equal("Mein Spiel", save.Name)
-        Assert.Equal("ETS2: Max (4D6178)", save.ProfileName)
+        Assert.Equal("Feierabend: Hamburg", save.Name)
+        Assert.Equal("ETS2: Erika M (4D6178)", save.ProfileName)
         Assert.Equal(New Date(2023, 11, 14, 22, 13, 20, DateTimeKind.Utc).ToLocalTime(), save.Savetime)
         Assert.EndsWith(Path.Combine("save", "1", "game.sii"), save.Path)
     End Sub
@@ -154,14 +158,17 @@ Public Class LibraryTests
         Try
             Dim layout As New TaskCompletionSource(Of String)
             Dim connected As New TaskCompletionSource(Of Boolean)
-            Dim connect As New Other.STWConnect("127.0.0.1")
-            AddHandler connect.AnlageChanged, Sub(name) layout.TrySetResult(name)
-            AddHandler connect.ConnectionStateChanged, Sub(state) connected.TrySetResult(state)
-            Assert.True(connected.Task.Wait(15000))
-            Assert.True(connected.Task.Result)
-            Assert.Equal("Musterstadt", layout.Task.Result)
-            Assert.Equal("Musterstadt", connect.Anlage)
-            connect.DisposeAsync().Wait()
+            Dim refresh As Task
+            Using connect As New Other.STWConnect("127.0.0.1")
+                AddHandler connect.AnlageChanged, Sub(name) layout.TrySetResult(name)
+                AddHandler connect.ConnectionStateChanged, Sub(state) connected.TrySetResult(state)
+                Assert.True(connected.Task.Wait(15000))
+                Assert.True(connected.Task.Result)
+                Assert.Equal("Musterstadt", layout.Task.Result)
+                Assert.Equal("Musterstadt", connect.Anlage)
+                refresh = CType(GetType(Other.STWConnect).GetField("RefreshTask", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(connect), Task)
+            End Using
+            Assert.True(refresh.Wait(5000))
         Finally
             simulator.Stop()
         End Try

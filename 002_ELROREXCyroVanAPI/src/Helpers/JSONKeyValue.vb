@@ -72,7 +72,7 @@ Namespace Helpers
 							'Wenn der PFad existiert muss 'nur' ein Wert hinzugefügt werden
 							If HasValue(String.Join(".", k.Take(i + 1))) Then
 								Dim jt As JToken = JSON.SelectToken(String.Join(".", k.Take(i + 1)))
-								jt.Last.AddAfterSelf(t)
+								CType(jt, JObject).Add(t)
 								JSON.SelectToken(String.Join(".", k.Take(i + 1))).Replace(jt)
 								Exit For
 							End If
@@ -80,7 +80,7 @@ Namespace Helpers
 							'Wert referenzieren
 							If t Is Nothing Then
 								If js Is Nothing Then
-									t = New JProperty(k(i), value)
+									t = New JProperty(k(i), If(value Is Nothing, Nothing, JToken.FromObject(value)))
 								Else
 									t = New JProperty(k(i), JToken.FromObject(value, js))
 								End If

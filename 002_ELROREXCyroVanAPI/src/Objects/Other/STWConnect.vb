@@ -19,6 +19,7 @@ Public Class STWConnect
     Private Client As New TcpClient()
 
     Private Sub Dispose() Implements IDisposable.Dispose
+        RefreshTaskCancellation.Cancel()
         RefreshTaskCancellation.Dispose()
         NetworkStream?.Dispose()
         Client?.Dispose()

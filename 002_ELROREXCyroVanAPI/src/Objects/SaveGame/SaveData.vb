@@ -31,19 +31,19 @@ Namespace Objects.SaveGame
 
                 Dim creationTime As Date = File.GetCreationTime(path)
 
-                Dim lines = System.IO.File.ReadAllText(IO.Path.Combine(path, "profile.sii")).Split(vbCr)
+                Dim lines = System.IO.File.ReadAllLines(IO.Path.Combine(path, "profile.sii"))
                 For Each line As String In lines
                     If (line.Trim().StartsWith("profile_name")) Then
-                        ProfileName = gameName & ": " & line.Split(":"c)(1).Trim() & " (" & path.Split(IO.Path.DirectorySeparatorChar).Last() & ")"
+                        ProfileName = gameName & ": " & line.Split({":"c}, 2)(1).Replace("""", "").Trim() & " (" & path.Split(IO.Path.DirectorySeparatorChar).Last() & ")"
                     End If
                 Next
 
                 SGFunctions.UncryptSIIFile(IO.Path.Combine(path, "save", savename, "info.sii"), False)
-                Dim infoLines = System.IO.File.ReadAllText(IO.Path.Combine(path, "save", savename, "info.sii")).Split(vbCr)
+                Dim infoLines = System.IO.File.ReadAllLines(IO.Path.Combine(path, "save", savename, "info.sii"))
                 For Each line As String In infoLines
 
                     If line.Trim().StartsWith("name:") Then
-                        Me.Name = line.Trim().Split(":"c)(1).Replace("""", "").Trim()
+                        Me.Name = line.Trim().Split({":"c}, 2)(1).Replace("""", "").Trim()
                     ElseIf (line.Trim().StartsWith("file_time:")) Then
                         Savetime = SGFunctions.GetDateFromTimestamp(CInt(line.Split(":"c)(1).Trim())).ToLocalTime()
                     End If
