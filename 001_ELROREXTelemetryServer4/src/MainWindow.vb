@@ -163,10 +163,11 @@ Public Class MainWindow
     End Sub
 
     ''' <summary>
-    ''' Closing the window only hides it in the tray. Environment.Exit in CMD_close is the only real
-    ''' exit.
+    ''' Closing the window by the user only hides it in the tray; a logoff or shutdown of Windows
+    ''' closes it. Else Environment.Exit in CMD_close is the only real exit.
     ''' </summary>
-    Private Sub Form1_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
+    Private Sub Form1_Closing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        If e.CloseReason <> CloseReason.UserClosing Then Return
         Log.Info("Minimize to Tray")
         Me.Visible = False
         e.Cancel = True

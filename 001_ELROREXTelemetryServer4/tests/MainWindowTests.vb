@@ -70,6 +70,9 @@ Public Class MainWindowTests
             Assert.False(window.IsDisposed)
             Invoke(window, "NI_telemetry_Click", window, EventArgs.Empty)
             Assert.True(window.Visible)
+            Dim shutdown As New Windows.Forms.FormClosingEventArgs(Windows.Forms.CloseReason.WindowsShutDown, False)
+            Invoke(window, "Form1_Closing", window, shutdown)
+            Assert.False(shutdown.Cancel)
         Finally
             Dispose(window)
         End Try

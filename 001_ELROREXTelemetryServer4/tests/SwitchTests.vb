@@ -57,7 +57,7 @@ Public Class SwitchTests
             program.Kill()
         End Try
         Assert.Equal("http delete urlacl url=http://+:25552/", NetshCalls()(2))
-        Assert.StartsWith("advfirewall firewall delete rule name=CyroVan Telemetry", NetshCalls()(3))
+        Assert.Equal("advfirewall firewall delete rule name=CyroVan Telemetry dir=in protocol=TCP localport=25552", NetshCalls()(3))
     End Sub
 
     ''' <summary>

@@ -100,6 +100,7 @@ Public Class ConnectionTests
         Assert.Equal(GenericState.Successful, idle.State)
         Assert.False(idle.IsTaskActive)
         Assert.Equal("", idle.VisibleID)
+        Assert.Equal("", idle.Shortcurency)
     End Function
 
     <Fact>
@@ -123,12 +124,15 @@ Public Class ConnectionTests
         Dim message = Raised(Of Objects.ChatSystem.ChatMessage)(Sub(raise) AddHandler conn.NewChatMessage, Sub(chat, msg) If chat.Subject = "Tour" Then raise(msg))
         Dim login = Raised(Of String)(Sub(raise) AddHandler user.UserLogIn, Sub(name) raise(name))
         Dim count = Raised(Of Integer)(Sub(raise) AddHandler user.NotificationCountChanged, Sub(type, value) If type = NotificationType.SpeditionTrailerNeedRepair Then raise(value))
+        Dim ownTask = Raised(Of Objects.Speditions.Task)(Sub(raise) AddHandler conn.OwnActTaskChanged, Sub(task) raise(task))
         server.Push("\newPM {""_ID"":1,""_Subject"":""Tour""} {""_ID"":5,""_Message"":""Hallo""}")
         server.Push("\userlogin ""Erika""")
         server.Push("\notificationcount 8 3")
         Assert.Equal("Hallo", (Await message).Message)
         Assert.Equal("Erika", Await login)
         Assert.Equal(3, Await count)
+        server.Push("\ownTaskRemoved")
+        Assert.Null(Await ownTask)
         Assert.Equal(3, user.NotificationDictionary(NotificationType.SpeditionTrailerNeedRepair))
     End Function
 

@@ -54,6 +54,8 @@ Public Class LibraryTests
         Dim copy = JSONManagement.FromJSON(Of Users.User)(JSONManagement.ToJSON(user))
         Assert.Equal(7, copy.ID)
         Assert.Equal("Max", copy.FormatName)
+        Assert.Equal(7, New Users.UserWithMapLocation(copy, 1, 2).ID)
+        Assert.Equal(TimeSpan.FromSeconds(90), Newtonsoft.Json.JsonConvert.DeserializeObject(Of TimeSpan)("90", New UTCTimeSpanConverter()))
     End Sub
 
     <Fact>
@@ -81,6 +83,8 @@ Public Class LibraryTests
         Assert.Empty(unit.MainPart.Variables("drivers").Array)
         Assert.Equal("500", unit.Parts("_nameless.p").Variables("money").Value)
         Assert.Throws(Of InvalidCastException)(Function() unit.MainPart.Variables("trucks").Value)
+        unit.MainPart.Variables("drivers").Array = {"_nameless.d1", "_nameless.d2"}
+        Assert.Contains(" drivers: 2" & vbNewLine & " drivers[0]: _nameless.d1" & vbNewLine & " drivers[1]: _nameless.d2", unit.ToString())
     End Sub
 
     <Fact>
@@ -198,6 +202,31 @@ Public Class LibraryTests
         Assert.Equal(New Date(2020, 2, 1, 1, 0, 0), data.Time)
         Assert.Equal("01203", data.Line)
         Assert.Equal(1234.5, data.Odometer)
+        Assert.Equal("", data.NextStop)
+        Assert.False(New OMSI.BusStop().isString("Markt"))
+        data.stringvars = New Telemetry.OMSI.StringVars With {.IBIS_Delay_min = "2", .IBIS_Delay_sec = "", .IBIS_Delay_state = "-"}
+        Assert.Equal(-TimeSpan.FromMinutes(2), data.Delay)
+    End Sub
+
+    <Fact>
+    Public Sub EnumValuesAreDistinct()
+        For Each type In {GetType(SpeditionChangeEntryType), GetType(TruckNeedsEnum)}
+            Assert.Equal([Enum].GetNames(type).Length, [Enum].GetValues(type).Cast(Of Integer)().Distinct().Count())
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub CompanyCitiesAreHashedByCompanyAndCity()
+        Dim first = JSONManagement.FromJSON(Of Maps.CompanyCity)("{""_ID"":1,""_Company"":{""_ID"":3},""_City"":{""_ID"":4}}")
+        Dim second = JSONManagement.FromJSON(Of Maps.CompanyCity)("{""_ID"":2,""_Company"":{""_ID"":3},""_City"":{""_ID"":4}}")
+        Assert.Single(New HashSet(Of Maps.CompanyCity) From {first, second})
+    End Sub
+
+    <Fact>
+    Public Sub OfflineTaskFromASavegameJobIsFinished()
+        Dim task As New Offline.OfflineTask(New PlayerJob With {.cargo = "cargo.holz", .source_company = "company.volatile.tradeaux.berlin", .target_company = "company.volatile.stokes.hamburg", .mass = 12000}, False)
+        task.FinishTask(New Telemetry.ETS.ETSData With {.job = New Telemetry.ETS.Job With {.cargo = New Telemetry.ETS.Cargo()}, .truck = New Telemetry.ETS.Truck()}, "")
+        Assert.Equal(ETSTaskState.Done, Assert.Single(task.TaskPositions).StateChangeTo)
     End Sub
 
     <Fact>

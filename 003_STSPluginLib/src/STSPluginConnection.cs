@@ -83,11 +83,12 @@ namespace STSPluginLib
                     do
                     {
                         Write("Connect: Waiting for Read Finished");
-                        // Polls every 10 ms with no timeout; if the server never sends a line this
-                        // loop never ends.
+                        // Polls every 10 ms with no timeout; it ends when the read thread ends, but
+                        // if the server keeps the connection open and never sends a line it never
+                        // ends.
                         Thread.Sleep(10);
                     }
-                    while (!ReadFinished);
+                    while (!ReadFinished && ReadThread.IsAlive);
                     STSStatus response = XMLUtils.FromXML<STSStatus>(ReadText);
                     // The greeting must be cleared before the first request, or it would be
                     // prefixed to that request's answer.
@@ -107,6 +108,7 @@ namespace STSPluginLib
                 {
                     Write(ex?.ToString());
                 }
+                Client.Close();
             }
 
             // Returns null both on failure and when already connected.
@@ -279,8 +281,8 @@ namespace STSPluginLib
                     string text = reader.ReadLine();
                     if (text == null)
                     {
-                        // Null means the server closed the stream; the thread ends without
-                        // clearing Connected.
+                        // Null means the server closed the stream.
+                        Disconnect();
                         return;
                     }
 
@@ -348,7 +350,8 @@ namespace STSPluginLib
                 string response = "";
                 if (waitAnswer)
                 {
-                    while (!ReadFinished)
+                    // Also ends when the read thread has seen the connection end.
+                    while (!ReadFinished && Connected)
                     {
                         Write("SendReceiveString: Waiting for Read Finished");
                         Thread.Sleep(10);

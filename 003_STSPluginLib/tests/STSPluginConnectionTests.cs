@@ -138,4 +138,43 @@ namespace STSPluginLib.Tests
             Assert.Null(XMLUtils.FromXML<STSZuglisteResponse>(""));
         }
     }
+
+    /// <summary>A simulator on 3691 that greets, reads one request and closes the connection.</summary>
+    public class ServerClosingTests
+    {
+        [Fact]
+        public void ServerClosingEndsTheConnection()
+        {
+            var listener = new System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 3691);
+            listener.Start();
+            var server = System.Threading.Tasks.Task.Run(() =>
+            {
+                using (var client = listener.AcceptTcpClient())
+                using (var reader = new StreamReader(client.GetStream()))
+                using (var writer = new StreamWriter(client.GetStream()) { AutoFlush = true })
+                {
+                    writer.WriteLine("<status code='300'>Willkommen</status>");
+                    reader.ReadLine();
+                }
+            });
+            try
+            {
+                using (var sts = new STSPluginConnection("127.0.0.1"))
+                {
+                    Assert.Equal(300, sts.Connect().Code);
+                    STSSimzeitResponse answer = new STSSimzeitResponse();
+                    var request = new Thread(() => answer = sts.Simzeit("Test")) { IsBackground = true };
+                    request.Start();
+                    Assert.True(request.Join(10000));
+                    Assert.Null(answer);
+                    Assert.False(sts.Connected);
+                    Assert.Throws<InvalidOperationException>(() => sts.Zugliste());
+                }
+            }
+            finally
+            {
+                listener.Stop();
+            }
+        }
+    }
 }

@@ -412,12 +412,13 @@ Public Class G15
 
         ' Runs on its own thread so the caller isn't blocked for the 30-second wait.
         Dim autoclose As New System.Threading.Thread(AddressOf Me.Autoclose)
-        autoclose.Start()
+        autoclose.Start(msgBoxImg)
     End Sub
 
-    Private Sub Autoclose()
+    Private Sub Autoclose(box As Object)
         System.Threading.Thread.Sleep(30000)
-        If msgboxOpen Then
+        ' Only the box this wait was started for is closed, not a later one.
+        If msgboxOpen AndAlso box Is msgBoxImg Then
             CloseMsgBox()
         End If
     End Sub

@@ -22,9 +22,8 @@ Public Class JSONSerializer(Of TType As Class)
         Dim serializer = New DataContractJsonSerializer(GetType(TType))
         Using stream = New MemoryStream()
             serializer.WriteObject(stream, instance)
-            ' Encoding.Default is the system ANSI code page. DeSerialize uses the same
-            ' encoding, so both directions stay consistent.
-            Return Encoding.Default.GetString(stream.ToArray())
+            ' The serializer writes UTF-8; DeSerialize reads the same encoding.
+            Return Encoding.UTF8.GetString(stream.ToArray())
         End Using
     End Function
     ''' <summary>
@@ -32,7 +31,7 @@ Public Class JSONSerializer(Of TType As Class)
     ''' </summary>
     ''' <param name="json"></param>
     Public Shared Function DeSerialize(ByVal json As String) As TType
-        Using stream = New MemoryStream(Encoding.Default.GetBytes(json))
+        Using stream = New MemoryStream(Encoding.UTF8.GetBytes(json))
             Dim serializer = New DataContractJsonSerializer(GetType(TType))
             ' TryCast gives Nothing instead of throwing when the result is not a TType.
             Return TryCast(serializer.ReadObject(stream), TType)

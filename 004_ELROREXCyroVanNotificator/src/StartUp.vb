@@ -18,7 +18,6 @@ Module StartUp
     Public ExecutionPath As String
     Public StartType As StartTypeEnum
     Public UpdateURL As String = "https://updates.example/Updates/CyroVan/"
-    Dim UpdateSite As String ' The update site's base URL, from the setting update.url.
     Public Settings As API.Helpers.JSONKeyValue = New API.Helpers.JSONKeyValue("{}")
 
     Private Sub Thread_time()
@@ -139,7 +138,6 @@ Module StartUp
 
         LoadSettings()
         UpdateURL = Settings.GetValue(Of String)("update.url", UpdateURL)
-        UpdateSite = UpdateURL
 
         Try
             If StartType <> StartTypeEnum.Debug Then
@@ -243,7 +241,9 @@ Module StartUp
         If Not g15 Is Nothing Then g15.DrawCyroVan("Melde an ...")
         Select Case Await conn.Login()
             Case API.Enums.LoginKeyAnswer.WrongKey
+                ' SetAPIKey connects anew and shows the user data itself.
                 SetAPIKey()
+                Return
         End Select
         ShowUserData()
     End Sub
@@ -271,7 +271,7 @@ Module StartUp
 
 #Region "Connection"
 
-    Private Async Sub Conn_TaskChanged(task As API.Objects.Speditions.Task) Handles conn.TaskChanged
+    Private Async Sub Conn_TaskChanged(task As API.Objects.Speditions.Task) Handles conn.TaskChanged, conn.OwnActTaskChanged
         actTask = Await conn.GetActTask()
         If g15 Is Nothing Then Return
         If actTask.IsTaskActive Then
@@ -285,12 +285,12 @@ Module StartUp
     Private Sub Conn_KickedFromServer(reason As String) Handles conn.KickedFromServer
         openNotification("Vom Server gekickt", reason)
         If Not AppDomain.CurrentDomain.BaseDirectory.Contains("Debug") Then
-            If Checking.UpdateAvailable(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "CyroVan"), UpdateSite & "Client/") Then
-                If My.Computer.FileSystem.FileExists(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "CyroVan", "Launcher.exe")) Then
-                    My.Computer.FileSystem.DeleteFile(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "CyroVan", "Launcher.exe"))
+            If Checking.UpdateAvailable(FilePath, UpdateURL) Then
+                If My.Computer.FileSystem.FileExists(Path.Combine(FilePath, "Launcher.exe")) Then
+                    My.Computer.FileSystem.DeleteFile(Path.Combine(FilePath, "Launcher.exe"))
                 End If
-                My.Computer.Network.DownloadFile(UpdateSite & "Client/Launcher.exe", Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "CyroVan", "Launcher.exe"))
-                Process.Start(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "CyroVan", "Launcher.exe"), UpdateSite & "Client/")
+                My.Computer.Network.DownloadFile(UpdateURL & "Launcher.exe", Path.Combine(FilePath, "Launcher.exe"))
+                Process.Start(Path.Combine(FilePath, "Launcher.exe"), UpdateURL)
                 End
             End If
         End If

@@ -134,6 +134,11 @@ Public Class NotificatorTests
         Assert.Contains("LCDLabel (4,31 146x9) weil sie nicht passt.", screen)
         App(g15).PressButton(3)
         Assert.DoesNotContain(Shown(g15), Function(c) c.Contains("Titel"))
+        ' The first box's 30 s wait leaves a later box open.
+        Threading.Thread.Sleep(2000)
+        g15.DrawMsgBox("Zweite", "Nachricht")
+        Threading.Thread.Sleep(29000)
+        Assert.Contains("LCDMarquee (4,4 152x8) Zweite", Shown(g15))
         App(g15).PressConfigure()
         Assert.True(configured)
     End Sub

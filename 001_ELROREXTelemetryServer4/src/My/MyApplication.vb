@@ -66,7 +66,7 @@ Namespace My
                     Dim info2 = New ProcessStartInfo() With {
                             .WindowStyle = ProcessWindowStyle.Hidden,
                             .FileName = "netsh",
-                            .Arguments = "advfirewall firewall delete rule name=""CyroVan Telemetry"" dir=in action=allow protocol=TCP localport=25552"}
+                            .Arguments = "advfirewall firewall delete rule name=""CyroVan Telemetry"" dir=in protocol=TCP localport=25552"}
                     Diagnostics.Process.Start(info2).WaitForExit()
 
                     Log.Info("Uninstall done.")

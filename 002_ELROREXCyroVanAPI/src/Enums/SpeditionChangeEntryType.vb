@@ -40,8 +40,8 @@ Public Enum SpeditionChangeEntryType
     TruckMaintenancePlanned = 26
     TruckMaintenanceAborted = 27
 
-    TrailerMaintenancePlanned = 26
-    TrailerMaintenanceAborted = 27
+    TrailerMaintenancePlanned = 28
+    TrailerMaintenanceAborted = 29
 End Enum
 
 End Namespace

@@ -16,8 +16,8 @@ Public Enum TruckNeedsEnum
     FixEngine = 11
     FixTransmission = 12
     TruckInRepairOrMaintenance = 13
-    FixSaddlePlate = 12
-    FixAirPressureUnit = 13
+    FixSaddlePlate = 16
+    FixAirPressureUnit = 17
     FixAlternator = 14
 
     TruckOnRoute = 15

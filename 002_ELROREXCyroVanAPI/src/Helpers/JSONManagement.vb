@@ -78,7 +78,7 @@ Namespace Helpers
 		End Function
 
 		Public Overrides Function CanConvert(type As Type) As Boolean
-			Return GetType(DateTime).IsAssignableFrom(type)
+			Return GetType(TimeSpan).IsAssignableFrom(type)
 		End Function
 
 		Public Overrides Sub WriteJson(writer As JsonWriter, value As Object, serializer As JsonSerializer)

@@ -24,12 +24,12 @@ Public Class APIConnection
                 Helpers.Funktionen.CallEvent(FerryUsedEvent, Sub() RaiseEvent FerryUsed(info.Arguments(0).ToString, info.Arguments(1).ToString, CInt(info.Arguments(2)), info.Arguments(3).ToString, info.Arguments(4).ToString))
             Case "\ownTaskChanged"
                 Try
-                    Helpers.Funktionen.CallEvent(TaskChangedEvent, Sub() RaiseEvent TaskChanged(Helpers.JSONManagement.FromJSON(Of Objects.Speditions.Task)(info.Arguments(0), Nothing)))
+                    Helpers.Funktionen.CallEvent(OwnActTaskChangedEvent, Sub() RaiseEvent OwnActTaskChanged(Helpers.JSONManagement.FromJSON(Of Objects.Speditions.Task)(info.Arguments(0), Nothing)))
                 Catch
-                    Helpers.Funktionen.CallEvent(TaskChangedEvent, Sub() RaiseEvent TaskChanged(Nothing))
+                    Helpers.Funktionen.CallEvent(OwnActTaskChangedEvent, Sub() RaiseEvent OwnActTaskChanged(Nothing))
                 End Try
             Case "\ownTaskRemoved"
-                Helpers.Funktionen.CallEvent(TaskChangedEvent, Sub() RaiseEvent TaskChanged(Nothing))
+                Helpers.Funktionen.CallEvent(OwnActTaskChangedEvent, Sub() RaiseEvent OwnActTaskChanged(Nothing))
             Case "\ownConvoyInfoChanged"
                 Helpers.Funktionen.CallEvent(OwnConvoyInfoChangedEvent, Sub() RaiseEvent OwnConvoyInfoChanged(Helpers.JSONManagement.FromJSON(Of Objects.Live.ConvoyInfo)(info.Arguments(0), Nothing)))
             Case "\ownConvoyInfoUpdated"

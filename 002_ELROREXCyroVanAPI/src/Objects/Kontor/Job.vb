@@ -238,7 +238,7 @@ Public Class Job
     End Function
 
     Public Overrides Function ToString() As String
-        Return "#O" & ID & " " & Source.ToString & " -> " & Destination.ToString
+        Return "#O" & ID & " " & Source?.ToString & " -> " & Destination?.ToString
     End Function
 
 End Class

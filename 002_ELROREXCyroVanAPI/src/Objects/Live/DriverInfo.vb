@@ -23,7 +23,7 @@ Namespace Objects.Live
         Public Sub RefreshData(datas As List(Of ConvoyInfoPart))
 
             For Each part As ConvoyInfoPart In datas
-                If part.IsValid AndAlso Not part.Prop.GetValue(v_data).ToString = part.Value.ToString Then
+                If part.IsValid AndAlso Not part.Prop.GetValue(v_data)?.ToString = part.Value?.ToString Then
                     If v_data.Update(part) Then
                         OnPropertyChanged(part.Key)
                     End If

@@ -53,6 +53,7 @@ Namespace Objects.Live
                 _Latitude = Response.GetValue(Of Double)("lat")
                 _Longitude = Response.GetValue(Of Double)("lon")
                 _Timezone = Response.GetValue(Of String)("timezone")
+                _Offset = Response.GetValue(Of Integer)("offset")
                 _Currency = Response.GetValue(Of String)("currency")
                 _ISP = Response.GetValue(Of String)("isp")
                 _Organization = Response.GetValue(Of String)("org")

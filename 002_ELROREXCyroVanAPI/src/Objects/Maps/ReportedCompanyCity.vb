@@ -30,7 +30,7 @@ Namespace Objects.Maps
         End Function
 
         Public Overrides Function GetHashCode() As Integer
-            Return ID
+            Return CompanyCity.GetHashCode()
         End Function
 
         Public Function CompareTo(obj As Object) As Integer Implements IComparable.CompareTo

@@ -83,7 +83,7 @@ Namespace Objects.OMSI
         End Sub
 
         Public Function isString(str As String) As Boolean
-            If str.ToLower = IBIS2.ToLower OrElse str.ToLower = IBIS1.ToLower OrElse str.ToLower = InternalName.ToLower Then
+            If String.Equals(str, IBIS2, StringComparison.CurrentCultureIgnoreCase) OrElse String.Equals(str, IBIS1, StringComparison.CurrentCultureIgnoreCase) OrElse String.Equals(str, InternalName, StringComparison.CurrentCultureIgnoreCase) Then
                 Return True
             End If
             Return False

@@ -99,7 +99,7 @@ Namespace Objects.Offline
         End Property
         Private v_needSync As Boolean
         Public ReadOnly Property CargoMarket As Enums.CargoMarketType
-        Public ReadOnly Property TaskPositions As List(Of TaskPosition)
+        Public ReadOnly Property TaskPositions As New List(Of TaskPosition)
 
         Public Sub New(ati As Objects.Live.ActiveUserTasks)
             If ati.ActTask Is Nothing Then Exit Sub

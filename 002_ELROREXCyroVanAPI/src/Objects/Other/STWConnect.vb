@@ -82,7 +82,12 @@ Public Class STWConnect
             NetworkStream?.Dispose()
             NetworkStream = Client.GetStream()
             NetworkStream.WriteTimeout = 5000
-            Dim result = SendReceiveString("<register name='ELROREX CyroVan' autor='ELROREX' version='0.9.3.26' protokoll='1' text='Aktuelles Stellwerk in CyroVan anzeigen' />")
+            Try
+                Dim result = SendReceiveString("<register name='ELROREX CyroVan' autor='ELROREX' version='0.9.3.26' protokoll='1' text='Aktuelles Stellwerk in CyroVan anzeigen' />")
+            Catch e As Exception
+                Log.Debug("STW TryConnect: register failed")
+                Return False
+            End Try
             Return True
         Else
             Client.Dispose()

@@ -91,6 +91,7 @@ Public Class SIIValue
         Set(value As String())
             If Not isArray AndAlso _Values(0) <> "0" Then Throw New InvalidCastException()
             _Values = value
+            _isArray = True
         End Set
     End Property
 

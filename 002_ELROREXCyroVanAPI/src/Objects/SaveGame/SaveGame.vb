@@ -297,7 +297,8 @@ Namespace Objects.SaveGame
         End Sub
 
         Public Sub save()
-            SIIData.Parts(SIIData.MainPart.Variables("event_queue").Value).Variables("data").Array.OrderBy(Function(x) SIIData.Parts(x).Variables("time").Value)
+            Dim queue = SIIData.Parts(SIIData.MainPart.Variables("event_queue").Value).Variables("data")
+            queue.Array = queue.Array.OrderBy(Function(x) CLng(SIIData.Parts(x).Variables("time").Value)).ToArray()
             SIIData.Save()
         End Sub
 

@@ -61,6 +61,7 @@ Public Class UserWithMapLocation
     Friend Sub New(user As User, LocationX As Double, LocationZ As Double)
         Me.InSped = user.InSped
         Me.UserName = user.UserName
+        Me.ID = user.ID
         Me.SpedName = If(user.Spedition Is Nothing, "", user.Spedition.Name)
         Me.SpedShortName = If(user.Spedition Is Nothing, "", user.Spedition.ShortName)
         Me.LocationX = LocationX

@@ -81,7 +81,7 @@ Namespace ServerCommunication.Answers
             Get
                 ' Only "USD" and "EUR" are shortened; any other currency code is returned
                 ' unchanged.
-                Return Currency.Replace("USD", "$").Replace("EUR", "€")
+                Return If(Currency, "").Replace("USD", "$").Replace("EUR", "€")
             End Get
         End Property
 #Region "Hidden"

@@ -56,7 +56,7 @@ Namespace Objects.Telemetry.OMSI
                         Dim delayTime = New TimeSpan(0, CInt(stringvars.IBIS_Delay_min.Trim),
                                                   If(stringvars.IBIS_Delay_sec = "", 0, CInt(CDbl(stringvars.IBIS_Delay_sec.Trim) / 10 * 60)))
 
-                        If stringvars.IBIS.Contains("@") AndAlso stringvars.IBIS.Split("@")(1)(3) = "/"c Then
+                        If stringvars.IBIS IsNot Nothing AndAlso stringvars.IBIS.Contains("@") AndAlso stringvars.IBIS.Split("@")(1)(3) = "/"c Then
                             'Student
                             Return If(stringvars.IBIS_Delay_state = "-", delayTime, -delayTime)
                         Else
@@ -210,7 +210,7 @@ Namespace Objects.Telemetry.OMSI
 
                 If stringvars.IBIS_Haltestelle_name IsNot Nothing Then Return stringvars.IBIS_Haltestelle_name.Trim()
                 If stringvars.Faremaster_Stop2 IsNot Nothing Then Return stringvars.Faremaster_Stop2.Split("@")(0).Trim()
-                Return stringvars.IBIS_busstop_name.Trim()
+                Return If(stringvars.IBIS_busstop_name, "").Trim()
             End Get
         End Property
 
