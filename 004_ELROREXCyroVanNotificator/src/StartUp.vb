@@ -291,6 +291,7 @@ Module StartUp
                 End If
                 My.Computer.Network.DownloadFile(UpdateURL & "Launcher.exe", Path.Combine(FilePath, "Launcher.exe"))
                 Process.Start(Path.Combine(FilePath, "Launcher.exe"), UpdateURL)
+                ni.Visible = False
                 End
             End If
         End If
