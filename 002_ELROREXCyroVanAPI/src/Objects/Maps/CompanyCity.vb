@@ -71,7 +71,7 @@ Namespace Objects.Maps
         End Function
 
         Public Overrides Function GetHashCode() As Integer
-            Return (Company.ID, City.ID).GetHashCode()
+            Return (Company?.ID, City?.ID).GetHashCode()
         End Function
 
         Public Function CompareTo(obj As Object) As Integer Implements IComparable.CompareTo
