@@ -5,10 +5,7 @@ Imports NLog
 Imports ELROREX.CyroVan.API.Objects
 Imports ELROREX.CyroVan.API.Enums
 Imports Google.Protobuf
-Imports ELROREX.CyroVan.Protocol.Order
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers
-Imports ELROREX.CyroVan.Protocol.Model
-Imports ELROREX.CyroVan.API.Extensions
 
 Namespace ServerCommunication
 

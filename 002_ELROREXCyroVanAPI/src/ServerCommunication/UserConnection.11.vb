@@ -1,23 +1,15 @@
 Imports ELROREX.CyroVan.API.ServerCommunication.Helper
-Imports ELROREX.CyroVan.API.Helper
 Imports ELROREX.CyroVan.API.Enums
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers
 Imports ELROREX.CyroVan.API.Objects
-Imports ELROREX.CyroVan.Protocol.Messages
 Imports System.IO.Compression
 Imports Google.Protobuf
 Imports Google.Protobuf.Collections
-Imports ELROREX.CyroVan.Protocol.Objects
-Imports GrpcConditions = ELROREX.CyroVan.Protocol.Enums.ConditionCodeEnum
 Imports UnitsNet
 Imports UnitsNet.Units
-Imports ELROREX.CyroVan.Protocol.Enums
 Imports System.Threading.Tasks
 Imports ELROREX.CyroVan.API.Objects.Speditions
-Imports ELROREX.CyroVan.API.Objects.Goods
 Imports ELROREX.CyroVan.API.Objects.Maps
-Imports ELROREX.CyroVan.API.Objects.DangerousGoods
-Imports ELROREX.CyroVan.Protocol.Objects.GoodDanger
 
 Namespace ServerCommunication
     Partial Public Class UserConnection

@@ -1,10 +1,7 @@
 Imports System.Net.Http
 Imports ELROREX.CyroVan.API.Enums
 Imports ELROREX.CyroVan.API.Objects
-Imports ELROREX.CyroVan.API.Objects.Commission
-Imports ELROREX.CyroVan.API.Objects.Jobs
 Imports ELROREX.CyroVan.API.Objects.Live
-Imports ELROREX.CyroVan.API.Objects.Rating
 Imports ELROREX.CyroVan.API.Objects.Speditions
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers
 

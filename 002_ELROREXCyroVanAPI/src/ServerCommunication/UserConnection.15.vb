@@ -2,12 +2,8 @@ Imports System.Net.Http.Headers
 Imports ELROREX.CyroVan.API.Enums
 Imports ELROREX.CyroVan.API.Enums.OrderEnum
 Imports ELROREX.CyroVan.API.Helpers
-Imports ELROREX.CyroVan.API.Objects.ApiTokens
-Imports ELROREX.CyroVan.API.Objects.Authentications
-Imports ELROREX.CyroVan.API.Objects.MapGroups
 Imports ELROREX.CyroVan.API.Objects.Speditions
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers
-Imports ELROREX.CyroVan.API.ServerCommunication.Exceptions
 Imports ELROREX.CyroVan.API.ServerCommunication.Helper
 
 Namespace ServerCommunication

@@ -2,7 +2,6 @@ Imports ELROREX.CyroVan.API.Enums
 Imports ELROREX.CyroVan.API.Objects
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers
 Imports ELROREX.CyroVan.API.ServerCommunication.Helper
-Imports ELROREX.CyroVan.API.ServerCommunication.Objects
 Imports ELROREX.CyroVan.API.Objects.Live
 Imports ELROREX.CyroVan.API.Objects.Speditions
 

@@ -1,18 +1,11 @@
 Imports ELROREX.CyroVan.API.Enums
-Imports ELROREX.CyroVan.API.Extensions
-Imports ELROREX.CyroVan.API.Files
-Imports ELROREX.CyroVan.API.Modules
 Imports ELROREX.CyroVan.API.Objects
-Imports ELROREX.CyroVan.API.Objects.Informations
 Imports ELROREX.CyroVan.API.Objects.Kontor
 Imports ELROREX.CyroVan.API.Objects.Live
-Imports ELROREX.CyroVan.API.Objects.Live.History
-Imports ELROREX.CyroVan.API.Objects.Monitorings
 Imports ELROREX.CyroVan.API.Objects.Speditions
 Imports ELROREX.CyroVan.API.Objects.Users
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers
 Imports ELROREX.CyroVan.API.ServerCommunication.Helper
-Imports ELROREX.CyroVan.Protocol.Orders
 
 Namespace ServerCommunication
 	Partial Public Class UserConnection

@@ -1,12 +1,8 @@
 Imports ELROREX.CyroVan.API.Enums
-Imports ELROREX.CyroVan.API.Logic
-Imports ELROREX.CyroVan.API.Objects.Garage
-Imports ELROREX.CyroVan.API.Objects.Graphic
 Imports ELROREX.CyroVan.API.Objects.Kontor
 Imports ELROREX.CyroVan.API.Objects.Maps
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers
 Imports ELROREX.CyroVan.API.ServerCommunication.Helper
-Imports ELROREX.CyroVan.Protocol.Messages
 
 Namespace ServerCommunication
     Partial Public Class UserConnection

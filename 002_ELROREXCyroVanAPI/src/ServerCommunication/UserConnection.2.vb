@@ -1,8 +1,5 @@
 Imports ELROREX.CyroVan.API.Enums
-Imports ELROREX.CyroVan.API.Interfaces.ServerCommunicationClient
 Imports ELROREX.CyroVan.API.Objects
-Imports ELROREX.CyroVan.API.Objects.Classes
-Imports ELROREX.CyroVan.API.Objects.Enums
 Imports ELROREX.CyroVan.API.Objects.Users
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers
 Imports ELROREX.CyroVan.API.ServerCommunication.Helper

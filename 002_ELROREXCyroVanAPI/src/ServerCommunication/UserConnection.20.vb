@@ -7,7 +7,6 @@ Imports Google.Protobuf.Collections
 Imports ELROREX.CyroVan.API.Enums
 Imports ELROREX.CyroVan.API.Objects
 Imports ELROREX.CyroVan.Protocol
-Imports System.ServiceModel
 Imports ELROREX.CyroVan.API.Objects.Kontor
 Imports ELROREX.CyroVan.API.Objects.Maps
 Imports ELROREX.CyroVan.API.Objects.Users

@@ -1,7 +1,5 @@
 Imports System.Security.Cryptography
 Imports ELROREX.CyroVan.API.Enums
-Imports ELROREX.CyroVan.API.Objects.Archive
-Imports ELROREX.CyroVan.API.Objects.Customers
 Imports ELROREX.CyroVan.API.Objects.Kontor
 Imports ELROREX.CyroVan.API.Objects.Speditions
 Imports ELROREX.CyroVan.API.Objects.TicketSystem
@@ -9,7 +7,6 @@ Imports ELROREX.CyroVan.API.Objects.Users
 Imports ELROREX.CyroVan.API.ServerCommunication
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers
 Imports ELROREX.CyroVan.API.ServerCommunication.Helper
-Imports ELROREX.CyroVan.API.ServerCommunication.Infos
 Imports ELROREX.CyroVan.Protocol
 
 Namespace ServerCommunication

@@ -1,10 +1,8 @@
 Imports ELROREX.CyroVan.API.Enums
-Imports ELROREX.CyroVan.API.Objects.Files
 Imports ELROREX.CyroVan.API.Objects.Money
 Imports ELROREX.CyroVan.API.Objects.Speditions
 Imports ELROREX.CyroVan.API.Objects.Users
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers
-Imports ELROREX.CyroVan.API.ServerCommunication.FilesHandler
 Imports ELROREX.CyroVan.API.ServerCommunication.Helper
 
 Namespace ServerCommunication

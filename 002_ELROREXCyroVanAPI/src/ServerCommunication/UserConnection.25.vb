@@ -1,11 +1,8 @@
 Imports ELROREX.CyroVan.API.Enums
-Imports ELROREX.CyroVan.API.Exceptions
 Imports ELROREX.CyroVan.API.Objects
-Imports ELROREX.CyroVan.API.Objects.Addresses
 Imports ELROREX.CyroVan.API.Objects.Speditions
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers
 Imports ELROREX.CyroVan.API.ServerCommunication.Helper
-Imports ELROREX.CyroVan.Protocol.Messages
 Imports Google.Protobuf
 
 Namespace ServerCommunication

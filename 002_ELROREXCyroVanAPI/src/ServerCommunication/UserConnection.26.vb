@@ -1,8 +1,6 @@
 Imports System.Net.Sockets
-Imports ELROREX.CyroVan.API.Api
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers
 Imports ELROREX.CyroVan.API.ServerCommunication.Helper
-Imports ELROREX.CyroVan.API.Users
 
 Namespace ServerCommunication
 Partial Public Class UserConnection

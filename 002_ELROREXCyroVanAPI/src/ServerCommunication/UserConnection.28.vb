@@ -1,11 +1,7 @@
 Imports ELROREX.CyroVan.API.Enums
 Imports ELROREX.CyroVan.API.Objects
-Imports ELROREX.CyroVan.API.Objects.Files
-Imports ELROREX.CyroVan.API.Objects.Notes
-Imports ELROREX.CyroVan.API.Objects.ReportGen
 Imports ELROREX.CyroVan.API.Objects.Speditions
 Imports ELROREX.CyroVan.API.Objects.Users
-Imports ELROREX.CyroVan.API.Objects.User_Data
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers
 Imports ELROREX.CyroVan.API.ServerCommunication.Helper
 

@@ -1,6 +1,5 @@
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers
 Imports ELROREX.CyroVan.API.ServerCommunication.Helper
-Imports ELROREX.CyroVan.API.ServerCommunication.OrderMessage
 Imports Google.Protobuf
 Imports UnitsNet
 

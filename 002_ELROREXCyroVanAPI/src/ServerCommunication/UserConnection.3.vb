@@ -1,6 +1,5 @@
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers
 Imports ELROREX.CyroVan.API.Enums
-Imports ELROREX.CyroVan.Protocol.Data
 Imports ELROREX.CyroVan.API.Objects
 
 Namespace ServerCommunication

@@ -1,15 +1,9 @@
 Imports System.Threading.Tasks
 Imports ELROREX.CyroVan.API.Enums
 Imports ELROREX.CyroVan.API.Helpers
-Imports ELROREX.CyroVan.API.LogSystem
-Imports ELROREX.CyroVan.API.News
-Imports ELROREX.CyroVan.API.Notifications
 Imports ELROREX.CyroVan.API.Objects
-Imports ELROREX.CyroVan.API.Objects.Common
-Imports ELROREX.CyroVan.API.Objects.Profile
 Imports ELROREX.CyroVan.API.Objects.TicketSystem
 Imports ELROREX.CyroVan.API.Objects.Users
-Imports ELROREX.CyroVan.API.Proto
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers
 Imports ELROREX.CyroVan.API.ServerCommunication.Helper
 Imports System.IO

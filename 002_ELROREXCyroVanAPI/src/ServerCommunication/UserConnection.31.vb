@@ -1,7 +1,5 @@
 Imports ELROREX.CyroVan.API.Objects.Maps
 Imports Newtonsoft.Json
-Imports ServerToPackWPF
-Imports ELROREX.CyroVan.Helper
 Imports ELROREX.CyroVan.API.Objects
 Imports ELROREX.CyroVan.API.ServerCommunication.Helper
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers

@@ -1,11 +1,8 @@
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers
 Imports ELROREX.CyroVan.API.Enums
-Imports ELROREX.CyroVan.API.Objects.Bank
-Imports ELROREX.CyroVan.API.Objects.Company
 Imports ELROREX.CyroVan.API.Objects.Kontor
 Imports ELROREX.CyroVan.API.Objects.Maps
 Imports ELROREX.CyroVan.API.Objects.Users
-Imports ELROREX.CyroVan.API.Objects.WarMap
 Imports NLog
 Imports System.Net.Mail
 Imports System.Security.Cryptography

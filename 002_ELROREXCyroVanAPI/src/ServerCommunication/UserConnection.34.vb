@@ -3,7 +3,6 @@ Imports ELROREX.CyroVan.API.Enums
 Imports ELROREX.CyroVan.API.Objects
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers
 Imports ELROREX.CyroVan.API.ServerCommunication.Helper
-Imports SixLabors.ImageSharp.Metadata.Profiles.Icc
 
 Namespace ServerCommunication
 Partial Public Class UserConnection

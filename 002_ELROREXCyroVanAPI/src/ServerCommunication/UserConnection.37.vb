@@ -1,15 +1,9 @@
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers
 Imports ELROREX.CyroVan.API.ServerCommunication.Helper
-Imports ELROREX.CyroVan.API.Attributes
 Imports ELROREX.CyroVan.API.Enums
-Imports ELROREX.CyroVan.API.Models.SpeditionSql.Octo.Enums
 Imports ELROREX.CyroVan.API.Objects.Speditions
-Imports ELROREX.CyroVan.API.Objects.System
 Imports ELROREX.CyroVan.API.Objects.Users
 Imports ELROREX.CyroVan.API.Objects.Live
-Imports ELROREX.CyroVan.API.Objects.Info
-Imports ELROREX.CyroVan.API.ClientCall
-Imports ELROREX.CyroVan.API.eLogBookDbModels
 
 Namespace ServerCommunication
 Partial Public Class UserConnection

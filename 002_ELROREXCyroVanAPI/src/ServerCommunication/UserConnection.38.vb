@@ -8,7 +8,6 @@ Imports ELROREX.CyroVan.API.Enums
 Imports ELROREX.CyroVan.API.Objects
 Imports ELROREX.CyroVan.API.Objects.Maps
 Imports ELROREX.CyroVan.API.Objects.Live
-Imports ELROREX.CyroVan.API.ServerCommunication.Server
 
 Namespace ServerCommunication
 

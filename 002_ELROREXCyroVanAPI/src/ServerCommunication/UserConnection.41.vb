@@ -1,4 +1,3 @@
-Imports ELROREX.CyroVan.Protocol.Client
 Imports ELROREX.CyroVan.API.Enums
 Imports ELROREX.CyroVan.API.Objects.Live
 Imports ELROREX.CyroVan.API.Objects.Money

@@ -1,7 +1,6 @@
 Imports ELROREX.CyroVan.API.Helpers
 Imports ELROREX.CyroVan.API.Objects.Live
 Imports ELROREX.CyroVan.API.ServerCommunication.Helper
-Imports ELROREX.CyroVan.Protocol.Messages
 Imports NLog
 
 Namespace ServerCommunication

@@ -1,4 +1,3 @@
-Imports ELROREX.CyroVan.API.Config
 Imports ELROREX.CyroVan.API.Enums
 Imports ELROREX.CyroVan.API.Objects
 Imports ELROREX.CyroVan.API.Objects.ChatSystem

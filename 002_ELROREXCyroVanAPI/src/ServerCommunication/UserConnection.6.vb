@@ -3,12 +3,10 @@ Imports ELROREX.CyroVan.API.Enums
 Imports ELROREX.CyroVan.API.Helpers
 Imports ELROREX.CyroVan.API.Objects
 Imports ELROREX.CyroVan.API.Objects.Live
-Imports ELROREX.CyroVan.API.Objects.Serial
 Imports ELROREX.CyroVan.API.Objects.TicketSystem
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers
 Imports Google.Protobuf.WellKnownTypes
 Imports ICSharpCode.SharpZipLib.Zip
-Imports SixLabors.ImageSharp
 
 Namespace ServerCommunication
 Partial Public Class UserConnection

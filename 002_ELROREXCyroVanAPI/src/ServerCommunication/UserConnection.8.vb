@@ -3,7 +3,6 @@ Imports ELROREX.CyroVan.API.Objects
 Imports ELROREX.CyroVan.API.Objects.Speditions
 Imports ELROREX.CyroVan.API.Objects.Telemetry
 Imports ELROREX.CyroVan.API.Objects.Telemetry.ETS
-Imports ELROREX.CyroVan.API.ServerCommunication.Ai
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers
 Imports ELROREX.CyroVan.API.Enums
 Imports ELROREX.CyroVan.API.Helpers

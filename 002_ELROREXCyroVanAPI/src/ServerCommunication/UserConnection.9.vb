@@ -1,11 +1,7 @@
 Imports System.Net.Security
 Imports System.Runtime.CompilerServices
-Imports System.Text.Json.Serialization
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers
-Imports ELROREX.CyroVan.API.ServerCommunication.EventHandlers
-Imports ELROREX.CyroVan.API.ServerCommunication.Events
 Imports ELROREX.CyroVan.API.ServerCommunication.Helper
-Imports ELROREX.CyroVan.Protocol.Messages
 Imports Google.Protobuf
 Imports NLog
 

@@ -1,5 +1,4 @@
 Imports ELROREX.CyroVan.API.Enums
-Imports ELROREX.CyroVan.API.Objects.Files
 Imports ELROREX.CyroVan.API.Objects.Kontor
 Imports ELROREX.CyroVan.API.ServerCommunication
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers

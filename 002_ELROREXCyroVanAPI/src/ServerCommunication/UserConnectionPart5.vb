@@ -1,16 +1,8 @@
-Imports ELROREX.CyroVan.API.ChatSystem
 Imports ELROREX.CyroVan.API.Enums
-Imports ELROREX.CyroVan.API.EventSystem
 Imports ELROREX.CyroVan.API.Objects
 Imports ELROREX.CyroVan.API.Objects.ChatSystem
-Imports ELROREX.CyroVan.API.Objects.DirectorySystem
 Imports ELROREX.CyroVan.API.Objects.Users
 Imports ELROREX.CyroVan.API.ServerCommunication.Answers
-Imports ELROREX.CyroVan.API.Settings
-Imports ELROREX.CyroVan.Protocol.Objects
-Imports ELROREX.CyroVan.Protocol.Requests.Shared.Commands
-Imports ELROREX.CyroVan.Protocol.Requests.User.Commands
-Imports ELROREX.CyroVan.Protocol.Requests.User.Commands.Changing
 
 Namespace ServerCommunication
 Partial Public Class UserConnection

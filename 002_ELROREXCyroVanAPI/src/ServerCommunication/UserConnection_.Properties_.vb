@@ -1,15 +1,5 @@
 Imports ELROREX.CyroVan.API.Enums
-Imports ELROREX.CyroVan.API.Models.DomainObjects
-Imports ELROREX.CyroVan.API.Models.DomainObjects.Bank
-Imports ELROREX.CyroVan.API.Models.DomainObjects.ChatsAndChatMessages
-Imports ELROREX.CyroVan.API.Models.DomainObjects.CompanysAndPartnerships
-Imports ELROREX.CyroVan.API.Models.DomainObjects.FixingEdit
-Imports ELROREX.CyroVan.API.Models.DomainObjects.Kontors
-Imports ELROREX.CyroVan.API.Models.DomainObjects.Users
-Imports ELROREX.CyroVan.API.Models.NotAuthorized
 Imports ELROREX.CyroVan.API.ServerCommunication.Helper
-Imports ELROREX.CyroVan.API.ServerCommunication.LogicObjects
-Imports ELROREX.CyroVan.Protocol.Commands.PushToClient.Convoy
 Namespace ServerCommunication
     Partial Public Class UserConnection
         Inherits AbstractClient

@@ -1,4 +1,3 @@
-Imports System.Text.Json.Serialization
 Namespace Objects.Maps
 
     Public Class Company

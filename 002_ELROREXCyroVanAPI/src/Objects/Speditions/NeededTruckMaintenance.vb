@@ -1,5 +1,4 @@
 Imports ELROREX.CyroVan.API.Enums
-Imports ELROREX.CyroVan.API.Objects.Trucks
 Imports UnitsNet
 Namespace Objects.Speditions
     Public Class NeededTruckMaintenance

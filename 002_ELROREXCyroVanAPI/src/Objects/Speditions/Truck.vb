@@ -1,5 +1,4 @@
 Imports ELROREX.CyroVan.API.Enums
-Imports System.Text.Json.Serialization
 Imports ELROREX.CyroVan.API.Objects.Users
 Imports UnitsNet
 Imports UnitsNet.Units

@@ -1,5 +1,4 @@
 Imports ELROREX.CyroVan.API.ServerCommunication.Helper
-Imports ELROREX.CyroVan.API.Serverside
 Imports ELROREX.CyroVan.API.Objects.Maps
 Imports ELROREX.CyroVan.API.Objects.Kontor
 Imports ELROREX.CyroVan.API.Helpers

@@ -1,4 +1,3 @@
-Imports ELROREX.CyroVan.Protocol.Messages
 
 Namespace Objects.Telemetry.ETS
 Public Class TelemetryEvents
