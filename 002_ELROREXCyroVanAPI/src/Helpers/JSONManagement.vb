@@ -37,7 +37,7 @@ Namespace Helpers
 			Return Enumerable.Concat(Of Reflection.MemberInfo)(fields, properties.Where(Function(propInfo) propInfo.CanWrite)).ToList
 		End Function
 
-		Protected Overrides Function CreateProperties(type As Type, memberSerialization__1 As MemberSerialization) As IList(Of JsonProperty)
+		Protected Overrides Function CreateProperties(type As Type, serialization As MemberSerialization) As IList(Of JsonProperty)
 			Return MyBase.CreateProperties(type, MemberSerialization.Fields)
 		End Function
 	End Class
@@ -46,7 +46,7 @@ Namespace Helpers
 		Inherits JsonConverter
 
 		Public Overrides Function ReadJson(reader As JsonReader, objectType As Type, existingValue As Object, serializer As JsonSerializer) As Object
-			Return New DateTime(serializer.Deserialize(Of Long)(reader) * 10000000)
+			Return New DateTime(serializer.Deserialize(Of Long)(reader) * TimeSpan.TicksPerSecond)
 		End Function
 
 		Public Overrides Function CanConvert(type As Type) As Boolean
@@ -74,7 +74,7 @@ Namespace Helpers
 		Inherits JsonConverter
 
 		Public Overrides Function ReadJson(reader As JsonReader, objectType As Type, existingValue As Object, serializer As JsonSerializer) As Object
-			Return New TimeSpan(serializer.Deserialize(Of Long)(reader) * 10000000)
+			Return New TimeSpan(serializer.Deserialize(Of Long)(reader) * TimeSpan.TicksPerSecond)
 		End Function
 
 		Public Overrides Function CanConvert(type As Type) As Boolean

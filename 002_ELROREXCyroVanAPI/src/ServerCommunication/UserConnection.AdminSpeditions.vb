@@ -17,48 +17,34 @@ Partial Public Class UserConnection
     'Admin SpedCMDS
 
     Public Async Function Admin_getSpedTasks(sped As Spedition) As Task(Of ListAnswer(Of PartialETSTaskInfo))
-        Dim result = Await DoRequestListAnswer(Of PartialETSTaskInfo)(OrderEnum.AdminSpedGetTasks, sped).ConfigureAwait(False)
-
-        Return result
+        Return Await DoRequestListAnswer(Of PartialETSTaskInfo)(OrderEnum.AdminSpedGetTasks, sped).ConfigureAwait(False)
     End Function
 
     Public Async Function Admin_getSpedRanks(sped As Spedition) As Task(Of ListAnswer(Of Rank))
-        Dim result = Await DoRequestListAnswer(Of Rank)(OrderEnum.AdminSpedGetRanks, sped).ConfigureAwait(False)
-
-        Return result
+        Return Await DoRequestListAnswer(Of Rank)(OrderEnum.AdminSpedGetRanks, sped).ConfigureAwait(False)
     End Function
 
     'This cannot be undone!
     Public Async Function AbortTask(id As Integer) As Task(Of GenericAnswer)
-        Dim result = Await DoRequestGeneric(OrderEnum.TaskAbort, id).ConfigureAwait(False)
-
-        Return result
+        Return Await DoRequestGeneric(OrderEnum.TaskAbort, id).ConfigureAwait(False)
     End Function
 
 
     Public Async Function Admin_getSpedBankAccount(sped As Spedition) As Task(Of ListAnswer(Of BankAccount))
-        Dim result = Await DoRequestListAnswer(Of BankAccount)(OrderEnum.AdminSpedGetBankAccounts, sped).ConfigureAwait(False)
-
-        Return result
+        Return Await DoRequestListAnswer(Of BankAccount)(OrderEnum.AdminSpedGetBankAccounts, sped).ConfigureAwait(False)
     End Function
 
     Public Async Function Admin_getSpedAnnouncement(sped As Spedition) As Task(Of Answer(Of String))
-        Dim result = Await DoRequestAnswer(Of String)(OrderEnum.AdminSpedGetAnnouncement, sped).ConfigureAwait(False)
-
-        Return result
+        Return Await DoRequestAnswer(Of String)(OrderEnum.AdminSpedGetAnnouncement, sped).ConfigureAwait(False)
     End Function
 
     Public Async Function Admin_setSpedAnnouncement(sped As Spedition, announcement As String) As Task(Of GenericAnswer)
-        Dim result = Await DoRequestGeneric(OrderEnum.AdminSpedSetAnnouncement, sped, announcement).ConfigureAwait(False)
-
-        Return result
+        Return Await DoRequestGeneric(OrderEnum.AdminSpedSetAnnouncement, sped, announcement).ConfigureAwait(False)
     End Function
 
 
     Public Async Function Admin_spedChangeName(sped As Spedition, name As String, shortname As String) As Task(Of GenericAnswer)
-        Dim result = Await DoRequestGeneric(OrderEnum.AdminSpedChangeName, sped, name, shortname).ConfigureAwait(False)
-
-        Return result
+        Return Await DoRequestGeneric(OrderEnum.AdminSpedChangeName, sped, name, shortname).ConfigureAwait(False)
     End Function
 
 #End Region

@@ -16,35 +16,27 @@ Partial Public Class UserConnection
     ''' <param name="subject"></param>
     ''' <returns></returns>
     Public Async Function ChatAddNew(subject As String) As Task(Of Answer(Of Chat))
-        Dim Answer = Await DoRequestAnswer(Of Chat)(OrderEnum.ChatAddNew, subject).ConfigureAwait(False)
-
-        Return Answer
+        Return Await DoRequestAnswer(Of Chat)(OrderEnum.ChatAddNew, subject).ConfigureAwait(False)
     End Function
 
     Public Async Function ChatGetUnreadCount() As Task(Of Answer(Of Integer))
-        Dim Answer = Await DoRequestAnswer(Of Integer)(OrderEnum.ChatUnreadCount).ConfigureAwait(False)
-
-        Return Answer
+        Return Await DoRequestAnswer(Of Integer)(OrderEnum.ChatUnreadCount).ConfigureAwait(False)
     End Function
 
     Public Async Function ChatMarkRead(chat As Chat) As Task(Of GenericAnswer)
-        Dim result = Await DoRequestGeneric(OrderEnum.ChatMarkRead, chat.ID).ConfigureAwait(False)
-        Return result
+        Return Await DoRequestGeneric(OrderEnum.ChatMarkRead, chat.ID).ConfigureAwait(False)
     End Function
 
     Public Async Function ChatSendMessage(chat As Chat, text As String, Optional answerto As ChatMessage = Nothing) As Task(Of GenericAnswer)
-        Dim result = Await DoRequestGeneric(OrderEnum.ChatSendMessage, chat.ID, text, If(answerto Is Nothing, 0, answerto.ID)).ConfigureAwait(False)
-        Return result
+        Return Await DoRequestGeneric(OrderEnum.ChatSendMessage, chat.ID, text, If(answerto Is Nothing, 0, answerto.ID)).ConfigureAwait(False)
     End Function
 
     Public Async Function ChatMofifyMessage(msg As ChatMessage, text As String) As Task(Of GenericAnswer)
-        Dim result = Await DoRequestGeneric(OrderEnum.ChatModifyMessage, msg.ID, text).ConfigureAwait(False)
-        Return result
+        Return Await DoRequestGeneric(OrderEnum.ChatModifyMessage, msg.ID, text).ConfigureAwait(False)
     End Function
 
     Public Async Function ChatDeleteMessage(msg As ChatMessage) As Task(Of GenericAnswer)
-        Dim result = Await DoRequestGeneric(OrderEnum.ChatDeleteMessage, msg.ID).ConfigureAwait(False)
-        Return result
+        Return Await DoRequestGeneric(OrderEnum.ChatDeleteMessage, msg.ID).ConfigureAwait(False)
     End Function
 
     Public Async Function PrepareTaskStart(telemetryData As ETSData) As Task(Of Answer(Of PrepareTaskInfo))

@@ -22,15 +22,15 @@ Public Structure DeliveryLogEntry
         End If
 
         Dim rawSourceCompany = Part.Variables("params").Array(1)
-        Dim rawLsestinationCompany = Part.Variables("params").Array(2)
+        Dim rawDestinationCompany = Part.Variables("params").Array(2)
 
         If Not rawSourceCompany = """""" Then
             _sourcecity = rawSourceCompany.Replace("""", "").Split("."c)(3)
             _sourcecompany = rawSourceCompany.Replace("""", "").Split("."c)(2)
         End If
-        If Not rawLsestinationCompany = """""" Then
-            _destinationcity = rawLsestinationCompany.Replace("""", "").Split("."c)(3)
-            _destinationcompany = rawLsestinationCompany.Replace("""", "").Split("."c)(2)
+        If Not rawDestinationCompany = """""" Then
+            _destinationcity = rawDestinationCompany.Replace("""", "").Split("."c)(3)
+            _destinationcompany = rawDestinationCompany.Replace("""", "").Split("."c)(2)
         End If
         _cargo = Part.Variables("params").Array(3).Replace("""", "")
         _value = CLng(Part.Variables("params").Array(5))
