@@ -80,13 +80,13 @@ Public Class G15
         Return pic
     End Function
 
-    Private Function DrawProgressBar(size As Drawing.Size, location As Drawing.Point, value As Integer, Optional max As Integer = 100, Optional dirction As ProgressBarDirection = ProgressBarDirection.LeftToRight, Optional style As BorderStyle = BorderStyle.ThreeDimensional) As LCDProgressBar
+    Private Function DrawProgressBar(size As Drawing.Size, location As Drawing.Point, value As Integer, Optional max As Integer = 100, Optional direction As ProgressBarDirection = ProgressBarDirection.LeftToRight, Optional style As BorderStyle = BorderStyle.ThreeDimensional) As LCDProgressBar
         If size.Width < 0 Then size.Width = LCDApp.DefaultSize.Width + size.Width
         If size.Height < 0 Then size.Height = LCDApp.DefaultSize.Height + size.Height
         Dim pb As New LCDProgressBar() With {
             .Maximum = max,
             .Value = value,
-            .Direction = dirction,
+            .Direction = direction,
             .Style = style,
             .Size = size,
             .Location = location
@@ -191,32 +191,32 @@ Public Class G15
 
     End Sub
 
-    Public Sub DrawTask(acttask As ServerCommunication.Answers.ActTaskAnswer, cim As Objects.Live.DriverInfo)
+    Public Sub DrawTask(acttask As ServerCommunication.Answers.ActTaskAnswer, driverInfo As Objects.Live.DriverInfo)
         ActView = ViewState.Task
 
 
 
         If acttask IsNot Nothing AndAlso acttask.IsTaskActive Then
-            Dim nowDestNicht As String = ""
-            Dim weitereDest As String = ""
-            Dim stundenrest As String = ""
-            Dim minutenrest As String = ""
+            Dim startText As String = ""
+            Dim destText As String = ""
+            Dim freight As String = ""
+            Dim weight As String = ""
 
             ' Company names are only appended while driving or waiting. In other states only the
             ' city names are shown.
-            If (cim.State = Enums.ConvoyInfoDriveState.InDrive) Or (cim.State = Enums.ConvoyInfoDriveState.Paused) Then
-                nowDestNicht = acttask.StartCity.Name & " (" & cim.Task_StartCompany & ")"
-                weitereDest = acttask.DestCity.Name & " (" & cim.Task_DestCompany & ")"
+            If (driverInfo.State = Enums.ConvoyInfoDriveState.InDrive) Or (driverInfo.State = Enums.ConvoyInfoDriveState.Paused) Then
+                startText = acttask.StartCity.Name & " (" & driverInfo.Task_StartCompany & ")"
+                destText = acttask.DestCity.Name & " (" & driverInfo.Task_DestCompany & ")"
             Else
-                nowDestNicht = acttask.StartCity.Name
-                weitereDest = acttask.DestCity.Name
+                startText = acttask.StartCity.Name
+                destText = acttask.DestCity.Name
             End If
 
             ' Divides by 1000 as a floating-point division. For example, 12500 becomes "12.5 t",
             ' formatted with the current culture.
-            minutenrest = acttask.FreightWeight / 1000 & " t"
+            weight = acttask.FreightWeight / 1000 & " t"
 
-            stundenrest = acttask.Freight.Name
+            freight = acttask.Freight.Name
             ' The four lines draw an arrow pointing up from the start marquee at y=28 to the
             ' destination marquee at y=0.
             If coll_task Is Nothing Then
@@ -226,48 +226,8 @@ Public Class G15
                         DrawLine(New Drawing.Point(5, 27), New Drawing.Point(5, 8)),
                         DrawLine(New Drawing.Point(2, 27), New Drawing.Point(8, 27))
                     }
-                marq_task_start = DrawMarquee(PixelFonts.Small, nowDestNicht, New Drawing.Size(74, 8), New Drawing.Point(0, 28))
-                marq_task_dest = DrawMarquee(PixelFonts.Small, weitereDest, New Drawing.Size(74, 8), New Drawing.Point(0, 0))
-                marq_task_weight = DrawMarquee(PixelFonts.Small, minutenrest, New Drawing.Size(65, 8), New Drawing.Point(9, 10))
-                marq_task_freight = DrawMarquee(PixelFonts.Small, stundenrest, New Drawing.Size(65, 8), New Drawing.Point(9, 19))
-
-                coll_task.Add(marq_task_start)
-                coll_task.Add(marq_task_dest)
-                coll_task.Add(marq_task_start)
-                coll_task.Add(marq_task_weight)
-                coll_task.Add(marq_task_freight)
-                coll_task.Add(DrawLine(New Drawing.Point(75, 0), New Drawing.Point(75, 36)))
-                coll_task.Add(DrawLine(New Drawing.Point(0, 36), New Drawing.Point(75, 36)))
-
-            Else
-                'Not First Start
-                marq_task_dest.Text = weitereDest
-                marq_task_freight.Text = stundenrest
-                marq_task_start.Text = nowDestNicht
-                marq_task_weight.Text = minutenrest
-            End If
-
-        ElseIf cim.State = Enums.ConvoyInfoDriveState.OMSI Then
-            Dim nowDestNicht As String = ""
-            Dim weitereDest As String = ""
-            Dim freight As String = ""
-            Dim weight As String = ""
-
-            nowDestNicht = cim.OMSI_Line & "/" & cim.OMSI_Circ
-            weitereDest = cim.OMSI_Dest
-            weight = cim.OMSI_Delay
-            freight = cim.OMSI_Next
-
-            If coll_task Is Nothing Then
-                coll_task = New List(Of LCDControl) From {
-                        DrawLine(New Drawing.Point(2, 11), New Drawing.Point(5, 8)),
-                        DrawLine(New Drawing.Point(8, 11), New Drawing.Point(5, 8)),
-                        DrawLine(New Drawing.Point(5, 27), New Drawing.Point(5, 8)),
-                        DrawLine(New Drawing.Point(2, 27), New Drawing.Point(8, 27))
-                    }
-
-                marq_task_start = DrawMarquee(PixelFonts.Small, nowDestNicht, New Drawing.Size(74, 8), New Drawing.Point(0, 28))
-                marq_task_dest = DrawMarquee(PixelFonts.Small, weitereDest, New Drawing.Size(74, 8), New Drawing.Point(0, 0))
+                marq_task_start = DrawMarquee(PixelFonts.Small, startText, New Drawing.Size(74, 8), New Drawing.Point(0, 28))
+                marq_task_dest = DrawMarquee(PixelFonts.Small, destText, New Drawing.Size(74, 8), New Drawing.Point(0, 0))
                 marq_task_weight = DrawMarquee(PixelFonts.Small, weight, New Drawing.Size(65, 8), New Drawing.Point(9, 10))
                 marq_task_freight = DrawMarquee(PixelFonts.Small, freight, New Drawing.Size(65, 8), New Drawing.Point(9, 19))
 
@@ -281,9 +241,49 @@ Public Class G15
 
             Else
                 'Not First Start
-                marq_task_dest.Text = weitereDest
+                marq_task_dest.Text = destText
                 marq_task_freight.Text = freight
-                marq_task_start.Text = nowDestNicht
+                marq_task_start.Text = startText
+                marq_task_weight.Text = weight
+            End If
+
+        ElseIf driverInfo.State = Enums.ConvoyInfoDriveState.OMSI Then
+            Dim startText As String = ""
+            Dim destText As String = ""
+            Dim freight As String = ""
+            Dim weight As String = ""
+
+            startText = driverInfo.OMSI_Line & "/" & driverInfo.OMSI_Circ
+            destText = driverInfo.OMSI_Dest
+            weight = driverInfo.OMSI_Delay
+            freight = driverInfo.OMSI_Next
+
+            If coll_task Is Nothing Then
+                coll_task = New List(Of LCDControl) From {
+                        DrawLine(New Drawing.Point(2, 11), New Drawing.Point(5, 8)),
+                        DrawLine(New Drawing.Point(8, 11), New Drawing.Point(5, 8)),
+                        DrawLine(New Drawing.Point(5, 27), New Drawing.Point(5, 8)),
+                        DrawLine(New Drawing.Point(2, 27), New Drawing.Point(8, 27))
+                    }
+
+                marq_task_start = DrawMarquee(PixelFonts.Small, startText, New Drawing.Size(74, 8), New Drawing.Point(0, 28))
+                marq_task_dest = DrawMarquee(PixelFonts.Small, destText, New Drawing.Size(74, 8), New Drawing.Point(0, 0))
+                marq_task_weight = DrawMarquee(PixelFonts.Small, weight, New Drawing.Size(65, 8), New Drawing.Point(9, 10))
+                marq_task_freight = DrawMarquee(PixelFonts.Small, freight, New Drawing.Size(65, 8), New Drawing.Point(9, 19))
+
+                coll_task.Add(marq_task_start)
+                coll_task.Add(marq_task_dest)
+                coll_task.Add(marq_task_start)
+                coll_task.Add(marq_task_weight)
+                coll_task.Add(marq_task_freight)
+                coll_task.Add(DrawLine(New Drawing.Point(75, 0), New Drawing.Point(75, 36)))
+                coll_task.Add(DrawLine(New Drawing.Point(0, 36), New Drawing.Point(75, 36)))
+
+            Else
+                'Not First Start
+                marq_task_dest.Text = destText
+                marq_task_freight.Text = freight
+                marq_task_start.Text = startText
                 marq_task_weight.Text = weight
             End If
         Else
@@ -293,30 +293,30 @@ Public Class G15
         End If
     End Sub
 
-    Public Sub DrawLiveData(cim As Objects.Live.DriverInfo)
+    Public Sub DrawLiveData(driverInfo As Objects.Live.DriverInfo)
         ActView = ViewState.Task
         Dim velo As String = ""
         Dim dist As String = ""
         Dim truck As String = ""
 
-        If (cim.State = Enums.ConvoyInfoDriveState.InDrive) Or (cim.State = Enums.ConvoyInfoDriveState.Paused) Then
-            If cim.SCS_Game = Enums.GameEnum.ATS Then
+        If (driverInfo.State = Enums.ConvoyInfoDriveState.InDrive) Or (driverInfo.State = Enums.ConvoyInfoDriveState.Paused) Then
+            If driverInfo.SCS_Game = Enums.GameEnum.ATS Then
                 ' Distances are divided down to miles here and to km below, which treats them as
                 ' metres. For example, 160934.4 m remaining / 1609.344 = 100 mi, and 250000 m /
                 ' 1000 = 250 km.
-                velo = CStr(Math.Round(Speed.FromKilometersPerHour(cim.SCS_Velocity).MilesPerHour, 0)) & " mph"
-                dist = CStr(Math.Round((cim.SCS_TotalDistance - cim.SCS_CurrentDistance) / 1609.344, 0)) & " mi"
+                velo = CStr(Math.Round(Speed.FromKilometersPerHour(driverInfo.SCS_Velocity).MilesPerHour, 0)) & " mph"
+                dist = CStr(Math.Round((driverInfo.SCS_TotalDistance - driverInfo.SCS_CurrentDistance) / 1609.344, 0)) & " mi"
             Else
-                velo = CStr(Math.Round(cim.SCS_Velocity)) & " km/h"
-                dist = CStr(Math.Round((cim.SCS_TotalDistance - cim.SCS_CurrentDistance) / 1000)) & " km"
+                velo = CStr(Math.Round(driverInfo.SCS_Velocity)) & " km/h"
+                dist = CStr(Math.Round((driverInfo.SCS_TotalDistance - driverInfo.SCS_CurrentDistance) / 1000)) & " km"
             End If
 
             ' showTruck is toggled by button 2, so the change only appears on the next live
             ' update.
             If showTruck Then
-                truck = cim.SCS_TruckManufactor & " " & cim.SCS_TruckModel
+                truck = driverInfo.SCS_TruckManufactor & " " & driverInfo.SCS_TruckModel
             Else
-                truck = cim.SCS_NearBy
+                truck = driverInfo.SCS_NearBy
             End If
 
             If coll_live Is Nothing Then
@@ -330,7 +330,7 @@ Public Class G15
                 ' The bar is filled by the remaining distance over the total distance, so it
                 ' shrinks as the job progresses. It spans the full width from y=36 to the bottom
                 ' edge.
-                pb_live_progress = DrawProgressBar(New Drawing.Size(LCDApp.DefaultSize.Width, -36), New Drawing.Point(0, 36), (cim.SCS_TotalDistance - cim.SCS_CurrentDistance), cim.SCS_TotalDistance, style:=BorderStyle.None)
+                pb_live_progress = DrawProgressBar(New Drawing.Size(LCDApp.DefaultSize.Width, -36), New Drawing.Point(0, 36), (driverInfo.SCS_TotalDistance - driverInfo.SCS_CurrentDistance), driverInfo.SCS_TotalDistance, style:=BorderStyle.None)
 
                 coll_live.Add(marq_live_dist)
                 coll_live.Add(marq_live_velocity)
@@ -346,8 +346,8 @@ Public Class G15
                     marq_live_velocity.Text = velo
                     marq_live_dist.Text = dist
                     marq_live_truck.Text = truck
-                    pb_live_progress.Value = cim.SCS_TotalDistance - cim.SCS_CurrentDistance
-                    pb_live_progress.Maximum = cim.SCS_TotalDistance
+                    pb_live_progress.Value = driverInfo.SCS_TotalDistance - driverInfo.SCS_CurrentDistance
+                    pb_live_progress.Maximum = driverInfo.SCS_TotalDistance
                 Catch
                 End Try
             End If

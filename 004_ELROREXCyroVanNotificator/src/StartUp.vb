@@ -6,7 +6,7 @@ Module StartUp
 #Region "Declarations"
 
     Dim WithEvents g15 As G15 ' G15 is initialised after settings are loaded.
-    Dim cim As API.Objects.Live.DriverInfo
+    Dim driverInfo As API.Objects.Live.DriverInfo
     Dim WithEvents conn As API.ServerCommunication.APIConnection
     Dim actTask As API.ServerCommunication.Answers.ActTaskAnswer
     Dim whoami As API.ServerCommunication.Answers.Answer(Of API.Objects.Live.WhoAmI)
@@ -186,19 +186,19 @@ Module StartUp
 #Region "Connectievents"
 
     Private Sub Conn_ConvoyInfoChanged(changed As API.Objects.Live.ConvoyInfo) Handles conn.OwnConvoyInfoChanged
-        cim = New API.Objects.Live.DriverInfo(changed)
+        driverInfo = New API.Objects.Live.DriverInfo(changed)
     End Sub
 
     Private Sub Conn_ConvoyInfoUpdated(changed As List(Of API.Objects.Live.ConvoyInfoPart)) Handles conn.OwnConvoyInfoUpdated
-        Dim oldDmg As Double = Math.Round(cim.SCS_DamageFreight, 1)
-        cim.RefreshData(changed)
-        If cim.State <> API.Enums.ConvoyInfoDriveState.NoGame Then
-            If Math.Abs(oldDmg - Math.Round(cim.SCS_DamageFreight, 1)) > 0.1 And Not g15 Is Nothing Then
-                g15.DrawMsgBox("Anhängerschaden!", "Erhöhung des Anhängerschadens auf " & cim.SCS_DamageFreight.ToString)
+        Dim oldDmg As Double = Math.Round(driverInfo.SCS_DamageFreight, 1)
+        driverInfo.RefreshData(changed)
+        If driverInfo.State <> API.Enums.ConvoyInfoDriveState.NoGame Then
+            If Math.Abs(oldDmg - Math.Round(driverInfo.SCS_DamageFreight, 1)) > 0.1 And Not g15 Is Nothing Then
+                g15.DrawMsgBox("Anhängerschaden!", "Erhöhung des Anhängerschadens auf " & driverInfo.SCS_DamageFreight.ToString)
             End If
-            If Not g15 Is Nothing Then g15.DrawLiveData(cim)
+            If Not g15 Is Nothing Then g15.DrawLiveData(driverInfo)
         Else
-            If Not g15 Is Nothing Then g15.DrawTask(Nothing, cim)
+            If Not g15 Is Nothing Then g15.DrawTask(Nothing, driverInfo)
         End If
     End Sub
 
@@ -254,14 +254,14 @@ Module StartUp
         If Not g15 Is Nothing Then g15.DrawCyroVan("Rufe Daten ab ...")
         actTask = Await conn.GetActTask()
         whoami = Await conn.GetWhoAmI()
-        cim = New API.Objects.Live.DriverInfo((Await conn.GetFullConvInfo()).Result)
+        driverInfo = New API.Objects.Live.DriverInfo((Await conn.GetFullConvInfo()).Result)
 
         If Not g15 Is Nothing Then
             g15.Clear()
             g15.DrawUserNameAndTime(New API.Objects.Users.User(whoami.Result.User))
-            g15.DrawLiveData(cim)
+            g15.DrawLiveData(driverInfo)
             If actTask.IsTaskActive Then
-                g15.DrawTask(actTask, cim)
+                g15.DrawTask(actTask, driverInfo)
             Else
                 g15.UnshowCollection(g15.coll_task)
             End If
@@ -275,7 +275,7 @@ Module StartUp
         actTask = Await conn.GetActTask()
         If g15 Is Nothing Then Return
         If actTask.IsTaskActive Then
-            g15.DrawTask(actTask, cim)
+            g15.DrawTask(actTask, driverInfo)
         Else
             g15.UnshowCollection(g15.coll_task)
         End If
