@@ -48,8 +48,8 @@ Public Class MainWindow
         For Each i As String In iplist
             Dim ip = ""
 
-            For Each services In i.Split("."c)
-                ip += If(ip = "", "", ".") + If(services.Length = 1, " " & services & " ", If(services.Length = 2, " " & services, services))
+            For Each octet In i.Split("."c)
+                ip += If(ip = "", "", ".") + If(octet.Length = 1, " " & octet & " ", If(octet.Length = 2, " " & octet, octet))
             Next
             LB_IPs.Items.Add(ip + ":25552")
         Next
@@ -73,9 +73,9 @@ Public Class MainWindow
             ' If the key does not exist, OpenSubKey returns Nothing and the exception goes to the
             ' Catch below, which shows State_Error.
             If Registry.LocalMachine.OpenSubKey("SOFTWARE\SCS Software\Euro Truck Simulator 2\Plugins").GetValueNames().Contains("ELROREXTelemetry") Then
-                Dim rets = False
-                Dim romsi = False
-                Dim rfs = False
+                Dim etsRunning = False
+                Dim omsiRunning = False
+                Dim fsRunning = False
 
                 ' ETS2 and ATS share ConnectedETS. Because of the ElseIf, ETS2 wins when both are
                 ' running.
@@ -91,7 +91,7 @@ Public Class MainWindow
                         LBL_ets_state.ForeColor = Color.DarkOrange
                         LBL_ets_state.Text = "ETS2"
                     End If
-                    rets = True
+                    etsRunning = True
                 ElseIf Process.GetProcessesByName("amtrucks").Count > 0 Then
                     If Server.ConnectedETS Then
                         LBL_status.Text = My.Resources.State_Connected_ATS
@@ -104,10 +104,10 @@ Public Class MainWindow
                         LBL_ets_state.ForeColor = Color.DarkOrange
                         LBL_ets_state.Text = "ATS"
                     End If
-                    rets = True
+                    etsRunning = True
                 Else
                     LBL_ets_state.ForeColor = Color.Red
-                    rets = False
+                    etsRunning = False
                 End If
 
                 ' Each running game overwrites LBL_status, so the last one checked (ETS, then
@@ -122,10 +122,10 @@ Public Class MainWindow
                         LBL_status.ForeColor = Color.DarkOrange
                         LBL_omsi_state.ForeColor = Color.DarkOrange
                     End If
-                    romsi = True
+                    omsiRunning = True
                 Else
                     LBL_omsi_state.ForeColor = Color.Red
-                    romsi = False
+                    omsiRunning = False
                 End If
 
                 If Process.GetProcessesByName("FlightSimulator").Count > 0 Then
@@ -138,15 +138,15 @@ Public Class MainWindow
                         LBL_status.ForeColor = Color.DarkOrange
                         LBL_fs_state.ForeColor = Color.DarkOrange
                     End If
-                    rfs = True
+                    fsRunning = True
                 Else
                     LBL_fs_state.ForeColor = Color.Red
-                    rfs = False
+                    fsRunning = False
                 End If
 
                 ' The generic "no game" text is used only when none of the three processes is
                 ' running.
-                If Not rets AndAlso Not romsi AndAlso Not rfs Then
+                If Not etsRunning AndAlso Not omsiRunning AndAlso Not fsRunning Then
                     LBL_status.Text = My.Resources.State_NoGame
                     LBL_status.ForeColor = Color.Red
                 End If

@@ -128,7 +128,6 @@ Namespace My
                         Else
                             Exit While
                         End If
-                        f = Nothing
                     End While
                 End If
             Next
