@@ -68,17 +68,16 @@ Public Class APIConnection
     Public Event TaskChanged(task As Objects.Speditions.Task)
 
     Protected Overrides Async Function Internallogin() As Task(Of LoginKeyAnswer)
-        Dim res As LoginKeyAnswer = Enums.LoginKeyAnswer.NoConnection
         If ClientKey = "" Then Return Enums.LoginKeyAnswer.WrongKey
         If State = Enums.ConnectionState.Authorized Then Return Enums.LoginKeyAnswer.Successful
         If State <> Enums.ConnectionState.Connected Then Return Enums.LoginKeyAnswer.NoConnection
 
         'Eigentlicher Login
         'Sende APIVersion und Key
-        Dim x = Await DoRequest(Enums.OrderEnum.APILogin, True, ClientKey, Helpers.Funktionen.GetAPIVersion()).ConfigureAwait(False)
+        Dim login = Await DoRequest(Enums.OrderEnum.APILogin, True, ClientKey, Helpers.Funktionen.GetAPIVersion()).ConfigureAwait(False)
 
-        If x.State = Enums.ServerCommunicationState.Done Or x.State = Enums.ServerCommunicationState.ErrorOccured Then
-            Select Case x.SA.Order
+        If login.State = Enums.ServerCommunicationState.Done Or login.State = Enums.ServerCommunicationState.ErrorOccured Then
+            Select Case login.SA.Order
                 Case "/loginOK"
                     Return Enums.LoginKeyAnswer.Successful
                 Case "/noSuchKey"
