@@ -83,7 +83,7 @@ Public Class STWConnect
             NetworkStream = Client.GetStream()
             NetworkStream.WriteTimeout = 5000
             Try
-                Dim result = SendReceiveString("<register name='ELROREX CyroVan' autor='ELROREX' version='0.9.3.26' protokoll='1' text='Aktuelles Stellwerk in CyroVan anzeigen' />")
+                SendReceiveString("<register name='ELROREX CyroVan' autor='ELROREX' version='0.9.3.26' protokoll='1' text='Aktuelles Stellwerk in CyroVan anzeigen' />")
             Catch e As Exception
                 Log.Debug("STW TryConnect: register failed")
                 Return False

@@ -12,13 +12,13 @@ Public Module SGFunctions
 
     Public Function UncryptSIIFile(path As String, Optional ignoreFail As Boolean = False) As Boolean
         Try
-            Dim fc As Byte() = File.ReadAllBytes(path)
-            If IsEncrypted(fc) Then
-                Dim body As Byte() = New Byte(fc.Length - 57) {}
+            Dim fileContent As Byte() = File.ReadAllBytes(path)
+            If IsEncrypted(fileContent) Then
+                Dim body As Byte() = New Byte(fileContent.Length - 57) {}
                 Dim iv As Byte() = New Byte(15) {}
 
-                Array.Copy(fc, 56, body, 0, body.Length)
-                Array.Copy(fc, 36, iv, 0, iv.Length)
+                Array.Copy(fileContent, 56, body, 0, body.Length)
+                Array.Copy(fileContent, 36, iv, 0, iv.Length)
 
                 Dim decryptedData As Byte() = AESDecrypt(body, KeyBytes, iv)
 
