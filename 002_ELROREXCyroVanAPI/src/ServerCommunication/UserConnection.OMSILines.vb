@@ -26,7 +26,7 @@ Partial Public Class UserConnection
     End Function
 
     Public Async Function OMSIRegisterStop(BusStop As Objects.OMSI.TripBusStop, ArrivalDelay As TimeSpan, DepartureDelay As TimeSpan, data As Objects.Telemetry.OMSI.OMSIData) As Task(Of Answers.Answer(Of Integer))
-        Return Await DoRequestAnswer(Of Integer)(OrderEnum.OMSIRegisterStop, BusStop.BusStop.ID, data.Odometer, CLng(ArrivalDelay.Ticks), CLng(DepartureDelay.Ticks), data.vars.humans_count)
+        Return Await DoRequestAnswer(Of Integer)(OrderEnum.OMSIRegisterStop, BusStop.BusStop.ID, data.Odometer, ArrivalDelay.Ticks, DepartureDelay.Ticks, data.vars.humans_count)
     End Function
 
     Public Async Function OMSIFinishLinie(Data As Objects.Telemetry.OMSI.OMSIData) As Task(Of Answers.Answer(Of Integer))

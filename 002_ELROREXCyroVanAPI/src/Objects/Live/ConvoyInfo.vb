@@ -139,7 +139,7 @@ Public Class ConvoyInfoPart
     End Function
 
     Public Overrides Function ToString() As String
-        Return Key.ToString & ":" & Value.ToString
+        Return Key & ":" & Value.ToString
     End Function
 End Class
 End Namespace

@@ -33,15 +33,15 @@ Namespace Objects.Telemetry.OMSI
                     End If
                     If stringvars.almex_s_versp IsNot Nothing Then
                         If stringvars.almex_s_versp = "--:--" Then Return New TimeSpan(0)
-                        Dim min As Integer = CInt(stringvars.almex_s_versp.Split(CChar(":"))(0).Trim)
-                        Dim sec As Integer = CInt(stringvars.almex_s_versp.Split(CChar(":"))(1).Trim)
+                        Dim min As Integer = CInt(stringvars.almex_s_versp.Split(":"c)(0).Trim)
+                        Dim sec As Integer = CInt(stringvars.almex_s_versp.Split(":"c)(1).Trim)
                         Return New TimeSpan(0, min, sec * If(stringvars.almex_s_versp.Trim.StartsWith("-"), -1, 1))
                     End If
 
                     If stringvars.AFR4_Display_Text IsNot Nothing Then
                         If stringvars.AFR4_Display_Text = "*****" Then Return New TimeSpan(0)
-                        Dim hour As Integer = CInt(stringvars.AFR4_Display_Text.Split(CChar(":"))(0).Trim.Trim("-"c))
-                        Dim sec As Integer = CInt(stringvars.AFR4_Display_Text.Split(CChar(":"))(1).Trim) + hour * 60
+                        Dim hour As Integer = CInt(stringvars.AFR4_Display_Text.Split(":"c)(0).Trim.Trim("-"c))
+                        Dim sec As Integer = CInt(stringvars.AFR4_Display_Text.Split(":"c)(1).Trim) + hour * 60
                         Return TimeSpan.FromSeconds(sec * If(stringvars.AFR4_Display_Text.Trim.StartsWith("-"), 1, -1))
                     End If
 
