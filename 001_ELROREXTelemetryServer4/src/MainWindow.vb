@@ -5,7 +5,7 @@ Public Class MainWindow
     Dim Server As Server
     Private Shared ReadOnly Log As NLog.Logger = NLog.LogManager.GetCurrentClassLogger()
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub MainWindow_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Icon = My.Resources.Telemetry_neu
         NI_telemetry.Icon = My.Resources.Telemetry_neu
 
@@ -166,7 +166,7 @@ Public Class MainWindow
     ''' Closing the window by the user only hides it in the tray; a logoff or shutdown of Windows
     ''' closes it. Else Environment.Exit in CMD_close is the only real exit.
     ''' </summary>
-    Private Sub Form1_Closing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub MainWindow_Closing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         If e.CloseReason <> CloseReason.UserClosing Then Return
         Log.Info("Minimize to Tray")
         Me.Visible = False
@@ -175,7 +175,7 @@ Public Class MainWindow
 
     Private Sub CMD_close_Click(sender As Object, e As EventArgs) Handles CMD_close.Click
         Log.Info("Closing")
-        ' Server stays Nothing if its constructor threw in Form1_Load.
+        ' Server stays Nothing if its constructor threw in MainWindow_Load.
         Server?.Stopp()
         ' NLog is flushed before Environment.Exit ends the process.
         NLog.LogManager.Shutdown()

@@ -71,7 +71,7 @@ Public Class MainWindowTests
             Invoke(window, "NI_telemetry_Click", window, EventArgs.Empty)
             Assert.True(window.Visible)
             Dim shutdown As New Windows.Forms.FormClosingEventArgs(Windows.Forms.CloseReason.WindowsShutDown, False)
-            Invoke(window, "Form1_Closing", window, shutdown)
+            Invoke(window, "MainWindow_Closing", window, shutdown)
             Assert.False(shutdown.Cancel)
         Finally
             Dispose(window)
